@@ -256,6 +256,7 @@ Partial Class Form1
         '
         Me.ProgressBarPageLoad.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.ProgressBarPageLoad.Location = New System.Drawing.Point(40, 95)
+        Me.ProgressBarPageLoad.Maximum = 1000
         Me.ProgressBarPageLoad.Name = "ProgressBarPageLoad"
         Me.ProgressBarPageLoad.Size = New System.Drawing.Size(741, 13)
         Me.ProgressBarPageLoad.Step = 1000
@@ -460,6 +461,7 @@ Partial Class Form1
         '
         Me.ButtonHide.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.ButtonHide.Location = New System.Drawing.Point(10, 0)
+        Me.ButtonHide.Maximum = 1000
         Me.ButtonHide.Name = "ButtonHide"
         Me.ButtonHide.Size = New System.Drawing.Size(30, 10)
         Me.ButtonHide.Step = 1000
