@@ -27,16 +27,19 @@ Public Module Begin
     Const SWITCH_ZOOM_W As String = "/zoom_w /zoom_W /Zoom_W /Zoom_w /ZOOM_W /zoom_width /zoom_Width /Zoom_width /Zoom_Width /ZOOM_WIDTH /zoom_horizontal /Zoom_horizontal /Zoom_Horizontal /zoom_Horizontal /ZOOM_HORIZONTAL /zoom_horiz /Zoom_horiz /Zoom_Horiz /zoom_Horiz /ZOOM_HORIZ"
     Const SWITCH_DISABLE As String = "/disable /Disable /DISABLE /disables /Disables /DISABLES /D /d"
 
+    ''' <summary>
+    ''' Shows the form on this thread. Under Mono a control's messages go to the thread that made
+    ''' its handle, and the WebBrowser makes its handle when it is created, so showing the form
+    ''' through th_ShowDialog would leave its typing and its page loads waiting on this thread.
+    ''' </summary>
     <STAThread()>
     Public Sub Main()
-        CreateForm(Environment.GetCommandLineArgs())
-        Form.th_ShowDialog.SetApartmentState(Threading.ApartmentState.STA)
-        Form.th_ShowDialog.Start()
-        Form.th_ShowDialog.Join()
+        Application.Run(CreateForm(Environment.GetCommandLineArgs()))
     End Sub
 
     ''' <summary>
-    ''' Shows Begin.Form modally; a second run while the form is showing is ignored.
+    ''' The target of Form1's th_ShowDialog: shows Begin.Form modally; a second run while the form
+    ''' is showing is ignored.
     ''' </summary>
     Public Sub worker_ShowDialog()
         If Form.completed_ShowDialog = 1 Then Exit Sub
@@ -52,7 +55,7 @@ Public Module Begin
     Public Function CreateForm(ByVal CmdLine As String()) As Form1
         Form = New Form1()
         Form.CmdLine = CmdLine
-        Form.strApplicationFolder = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+        Form.strApplicationFolder = Application.StartupPath
         Form.strProgramFilesFolder = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         Form.strApplicationDataFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "NeuViewer")
         Form.strApplicationDataNotesFolder = Path.Combine(Form.strApplicationDataFolder, "Notes")

@@ -536,7 +536,7 @@ cleanup:
     ''' of the file; a larger value resumes below the last entry taken on the previous run.
     ''' </summary>
     Public Sub worker_ImportFile()
-        Dim bSkip As DialogResult
+        Dim bSkip As DialogResult = worker_bSkip
         Dim strImportFile As String
         Dim nStrlen As Integer          ' String Length Analyzer
         Dim nImport As Integer            ' Max Number of URL Addresses to Import

@@ -49,6 +49,7 @@ Partial Public Class Form1
                 ' The worker thread reads these fields, so they are set before it starts.
                 worker_strImportFile = strImportFile
                 worker_strImportFilter = strImportFilter
+                worker_bSkip = isPerformDeepSearchDialogResult
                 ' Only one import thread runs at a time; a live one is left alone.
                 If th_ImportFile.IsAlive = False Then
                     th_ImportFile = New System.Threading.Thread(AddressOf worker_ImportFile)
@@ -184,7 +185,7 @@ EH:
         ButtonHide.Value = nTotal
         UpdateTextStatus(Me)
     End Sub
-    Public Sub WebBrowser1_NewWindow(sender As System.Windows.Forms.WebBrowser, e As System.ComponentModel.CancelEventArgs)
+    Public Sub WebBrowser1_NewWindow(sender As System.Windows.Forms.WebBrowser, e As System.ComponentModel.CancelEventArgs) Handles WebBrowser1.NewWindow
         If isLock = False Then
             StartNewWindow(Begin.Form, 0, False, True)
         End If

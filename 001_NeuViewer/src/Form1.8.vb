@@ -102,7 +102,7 @@ Partial Public Class Form1
 
         On Error GoTo ErrorHandler
 
-        strCommandLine = """" & strProgram & """"
+        strCommandLine = strProgram
         strTargetParam = strParams
         System.Diagnostics.Process.Start(strCommandLine, strTargetParam)
 

@@ -159,6 +159,7 @@ Partial Public Class Form1
 	Public worker_ZoomIn, worker_ZoomOut, worker_MyWeb As Object
 
 	Public worker_strImportFile, worker_strImportFilter As String
+	Public worker_bSkip As DialogResult
 	Public worker_strTitleHold As String
     Public strLogHold As String
 	Public nButtonFallBackIEClicked As Integer
