@@ -42,6 +42,93 @@ Module Browser
         Return lines
     End Function
 
+    ''' <summary>
+    ''' Answers the next window of this title with these keys, from another process, so that a
+    ''' modal box that the browser is about to show can be answered.
+    ''' </summary>
+    Public Function Answer(ByVal title As String, ByVal ParamArray keys As String()) As Process
+        Return Answers({title, "key --delay 150 " & String.Join(" ", keys)})
+    End Function
+
+    ''' <summary>
+    ''' Answers windows one after another: a title, then the xdotool words that answer it.
+    ''' </summary>
+    Public Function Answers(ByVal titlesAndWords As String()) As Process
+        Dim command As String = ""
+        For i As Integer = 0 To titlesAndWords.Length - 1 Step 2
+            command &= " search --sync --name ""^" & titlesAndWords(i) & "$"" windowfocus --sync %1 sleep 0.5 " & titlesAndWords(i + 1)
+        Next
+        Return Process.Start("xdotool", command)
+    End Function
+
+    ''' <summary>
+    ''' Serves pages from this machine: a path's page, or 404; the last request's Authorization
+    ''' header is kept in Authorization.
+    ''' </summary>
+    Public ReadOnly Pages As New Dictionary(Of String, String)
+    Public Authorization As String
+    Private listener As Net.HttpListener
+    Private nPort As Integer
+
+    Public Function Served(ByVal pathAndQuery As String) As String
+        If listener Is Nothing Then
+            Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            probe.Start()
+            nPort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+            probe.Stop()
+            listener = New Net.HttpListener()
+            listener.Prefixes.Add("http://127.0.0.1:" & nPort & "/")
+            listener.Start()
+            Dim serve As New Threading.Thread(
+                Sub()
+                    Do
+                        Dim context = listener.GetContext()
+                        Authorization = context.Request.Headers("Authorization")
+                        Dim page As String = Nothing
+                        If Not Pages.TryGetValue(context.Request.Url.PathAndQuery, page) Then context.Response.StatusCode = 404
+                        Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(If(page, "not found"))
+                        context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                        context.Response.Close()
+                    Loop
+                End Sub)
+            serve.IsBackground = True
+            serve.Start()
+        End If
+        Return "127.0.0.1:" & nPort & pathAndQuery
+    End Function
+
+    ''' <summary>
+    ''' A page file of its own with this title and body.
+    ''' </summary>
+    Public Function PageFile(ByVal name As String, ByVal title As String, ByVal body As String) As String
+        Directory.CreateDirectory(TestFolder)
+        Dim file As String = Path.Combine(TestFolder, name)
+        IO.File.WriteAllText(file, "<html><head><title>" & title & "</title></head><body>" & body & "</body></html>")
+        Return "file://" & file
+    End Function
+
+    ''' <summary>
+    ''' Types an address into the address bar, clicks Go and waits for the page.
+    ''' </summary>
+    Public Sub Go(ByVal form As NeuViewer.Form1, ByVal address As String)
+        Dim nLoads As Integer = 0
+        Dim counter As WebBrowserDocumentCompletedEventHandler = Sub() nLoads += 1
+        AddHandler form.WebBrowser1.DocumentCompleted, counter
+        form.ComboBoxAddress.Text = address
+        form.ButtonGo.PerformClick()
+        Pump(Function() nLoads > 0)
+        RemoveHandler form.WebBrowser1.DocumentCompleted, counter
+    End Sub
+
+    ''' <summary>
+    ''' Starts on a page and waits until it is loaded.
+    ''' </summary>
+    Public Function StartOn(ByVal address As String, ByVal ParamArray words As String()) As NeuViewer.Form1
+        Dim form = Start(New String() {address}.Concat(words).ToArray())
+        Pump(Function() form.WebBrowser1.Url IsNot Nothing AndAlso form.WebBrowser1.Url.ToString() <> "about:blank" AndAlso form.isFirstNavigate)
+        Return form
+    End Function
+
     Public Function Pump(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
         Dim until As Date = Date.Now.AddSeconds(seconds)
         Do Until condition() OrElse Date.Now > until

@@ -698,8 +698,6 @@ cleanup:
             '''' Is It in Wait (Busy) Mode
             If ButtonImport.Text.Trim() = "Wait" Then
                 bKillSearch = True
-            Else
-                Me.ButtonImport.Text = "&Import" ' Last Restore
             End If
         End If
         '''' End of Standard Import

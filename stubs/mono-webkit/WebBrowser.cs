@@ -10,6 +10,7 @@
 using System;
 using System.IO;
 using System.Net;
+using System.Reflection;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
@@ -20,6 +21,10 @@ namespace Mono.WebKit
 {
     public class WebBrowser : IWebBrowser, INavigation
     {
+        // Mono's WebBrowser offers the page's Document only once the load has finished; under
+        // Internet Explorer it is there from Navigated on, and the program reads it there.
+        static readonly FieldInfo DocumentReady = typeof(WebBrowserBase).GetField("documentReady", BindingFlags.NonPublic | BindingFlags.Instance);
+        Control host;
         Node page;
         int load;
 
@@ -29,18 +34,23 @@ namespace Mono.WebKit
         public event LoadFinishedEventHandler LoadFinished;
         public event StatusChangedEventHandler StatusChanged;
 
-        public bool Load(IntPtr handle, int width, int height) { return true; }
+        public bool Load(IntPtr handle, int width, int height)
+        {
+            host = Control.FromHandle(handle);
+            return true;
+        }
 
         public IDocument Document { get { return page; } }
         public INavigation Navigation { get { return this; } }
 
         // Starts a load: the status and LoadStarted at once, the page itself later, from the
-        // message loop.
+        // message loop, under its address as a URI writes it (a space as %20).
         public void Go(string url)
         {
             StatusChanged?.Invoke(this, new StatusChangedEventArgs(url, 0));
             LoadStarted?.Invoke(this, new LoadStartedEventArgs(url, ""));
-            Show(url, Fetch(url));
+            Uri address;
+            Show(Uri.TryCreate(url, UriKind.Absolute, out address) ? address.AbsoluteUri : url, Fetch(url));
         }
 
         public void Go(string url, LoadFlags flags) { Go(url); }
@@ -96,6 +106,7 @@ namespace Mono.WebKit
         {
             if (current != load) return;
             page = loaded;
+            DocumentReady.SetValue(host, true);
             LoadCommited?.Invoke(this, new LoadCommitedEventArgs(loaded.Url));
             for (int progress = 1; progress <= 2; progress++)
             {
