@@ -33,11 +33,12 @@ Module Browser
     End Function
 
     ''' <summary>
-    ''' The lines logged since the last call by the stand-ins that the browser started.
+    ''' The lines logged by the stand-ins that the browser started since the last call, once there
+    ''' are at least nLines of them (they run on their own, a moment later).
     ''' </summary>
-    Public Function Started() As String()
-        If Not File.Exists(StartedLog) Then Return {}
-        Dim lines As String() = File.ReadAllLines(StartedLog)
+    Public Function Started(Optional ByVal nLines As Integer = 0) As String()
+        Pump(Function() StartedLines().Length >= nLines, 5)
+        Dim lines As String() = StartedLines()
         File.Delete(StartedLog)
         Return lines
     End Function
@@ -51,19 +52,34 @@ Module Browser
     End Function
 
     ''' <summary>
-    ''' Answers windows one after another: a title, then the xdotool words that answer it.
+    ''' Answers windows one after another: a title, then the xdotool words that answer it, where
+    ''' "type" takes the rest of the words as text and a "\n" ending them presses Return. The keys
+    ''' are sent again while the window stays open, in case it was not ready for them.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
-        Dim command As String = ""
+        Dim script As String = Path.Combine(TestFolder, "answers.sh")
+        Dim lines As New List(Of String)
         For i As Integer = 0 To titlesAndWords.Length - 1 Step 2
-            command &= " search --sync --name ""^" & titlesAndWords(i) & "$"" windowfocus --sync %1 sleep 0.5 " & titlesAndWords(i + 1)
+            ' A box with no title is found by its OK button.
+            Dim search As String = "xdotool search --onlyvisible --name '^" & If(titlesAndWords(i) = "", "OK", titlesAndWords(i)) & "$' "
+            Dim words As String = titlesAndWords(i + 1)
+            Dim keys As String = words
+            If words.StartsWith("type ") Then
+                lines.Add(search.Replace("search ", "search --sync ") & "sleep 0.7 windowfocus %1 sleep 0.3 type '" & words.Substring(5).Replace("\n", "") & "'")
+                keys = "key Return"
+            Else
+                lines.Add(search.Replace("search ", "search --sync ") & "sleep 0.7")
+            End If
+            lines.Add("while " & search & "> /dev/null; do " & search & "windowfocus %1 sleep 0.3 " & keys & "; sleep 1; done")
         Next
-        Return Process.Start("xdotool", command)
+        Directory.CreateDirectory(TestFolder)
+        File.WriteAllText(script, String.Join(vbLf, lines) & vbLf)
+        Return Process.Start("sh", script)
     End Function
 
     ''' <summary>
-    ''' Serves pages from this machine: a path's page, or 404; the last request's Authorization
-    ''' header is kept in Authorization.
+    ''' Serves pages from this machine: a path's page, or 404; a path under /private asks for a
+    ''' login first. The last request's Authorization header is kept in Authorization.
     ''' </summary>
     Public ReadOnly Pages As New Dictionary(Of String, String)
     Public Authorization As String
@@ -86,6 +102,10 @@ Module Browser
                         Authorization = context.Request.Headers("Authorization")
                         Dim page As String = Nothing
                         If Not Pages.TryGetValue(context.Request.Url.PathAndQuery, page) Then context.Response.StatusCode = 404
+                        If context.Request.Url.AbsolutePath.StartsWith("/private") And Authorization Is Nothing Then
+                            context.Response.StatusCode = 401
+                            context.Response.AddHeader("WWW-Authenticate", "Basic realm=""private""")
+                        End If
                         Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(If(page, "not found"))
                         context.Response.OutputStream.Write(bytes, 0, bytes.Length)
                         context.Response.Close()
@@ -125,8 +145,19 @@ Module Browser
     ''' </summary>
     Public Function StartOn(ByVal address As String, ByVal ParamArray words As String()) As NeuViewer.Form1
         Dim form = Start(New String() {address}.Concat(words).ToArray())
-        Pump(Function() form.WebBrowser1.Url IsNot Nothing AndAlso form.WebBrowser1.Url.ToString() <> "about:blank" AndAlso form.isFirstNavigate)
+        Pump(Function() form.isFirstNavigate)
         Return form
+    End Function
+
+    ''' <summary>
+    ''' Clicks a control that has no PerformClick, such as a check box.
+    ''' </summary>
+    Public Sub Click(ByVal control As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    Private Function StartedLines() As String()
+        Return If(File.Exists(StartedLog), File.ReadAllLines(StartedLog), {})
     End Function
 
     Public Function Pump(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean

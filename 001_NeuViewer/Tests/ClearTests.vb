@@ -1,14 +1,28 @@
 Public Class ClearTests
 
     <Fact>
-    Public Sub YesClearsOnlyTheAddressBar()
-        Dim form = Browser.Start("file:///tmp/site/page.html")
-        Assert.True(Browser.Pump(Function() form.Text.Contains("My Test Page")))
+    Public Sub YesClearsTheAddressBarAndNoClearsTheRest()
+        Dim first = Browser.PageFile("first.html", "First", "1")
+        Dim form = Browser.StartOn(first, "/user", "bob", "/password", "pw")
+        Browser.Go(form, Browser.PageFile("second.html", "Second", "2"))
+
         Dim answer = Browser.Answer("Clear", "Return")
         form.ButtonClear.PerformClick()
         answer.WaitForExit()
-        Console.WriteLine("CLEAR " & form.ComboBoxAddress.Text & "|" & form.ComboBoxAddress.SelectedIndex & "|" & form.strPageArray.Count)
         Assert.Equal("", form.ComboBoxAddress.Text)
+        Assert.Equal(2, form.strPageArray.Count)
+
+        form.TextBoxZoomHorizontal.Text = "300"
+        Browser.Pump(Function() False, 1)
+        answer = Browser.Answer("Clear", "n")
+        form.ButtonClear.PerformClick()
+        answer.WaitForExit()
+        Assert.Equal(0, form.strPageArray.Count)
+        Assert.Empty(form.ComboBoxAddress.Items)
+        Assert.Equal("", form.TextBoxUser.Text)
+        Assert.Equal("", form.TextBoxPass.Text)
+        Assert.Equal(CInt(form.nWidth).ToString(), form.TextBoxZoomHorizontal.Text)
+        Assert.Equal(1, form.nImportAddrOffset)
         form.Close()
     End Sub
 
