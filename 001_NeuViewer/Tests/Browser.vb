@@ -53,8 +53,7 @@ Module Browser
 
     ''' <summary>
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
-    ''' "type" takes the rest of the words as text and a "\n" ending them presses Return. The keys
-    ''' are sent again while the window stays open, in case it was not ready for them.
+    ''' "type" takes the rest of the words as text and a "\n" ending them presses Return.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -65,12 +64,13 @@ Module Browser
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
             If words.StartsWith("type ") Then
-                lines.Add(search.Replace("search ", "search --sync ") & "sleep 0.7 windowfocus %1 sleep 0.3 type '" & words.Substring(5).Replace("\n", "") & "'")
+                lines.Add("timeout 30 " & search.Replace("search ", "search --sync ") & "sleep 1 type --window %1 '" & words.Substring(5).Replace("\n", "") & "'")
                 keys = "key Return"
             Else
-                lines.Add(search.Replace("search ", "search --sync ") & "sleep 0.7")
+                lines.Add("timeout 30 " & search.Replace("search ", "search --sync ") & "sleep 1")
             End If
-            lines.Add("while " & search & "> /dev/null; do " & search & "windowfocus %1 sleep 0.3 " & keys & "; sleep 1; done")
+            ' The keys are sent again while the window stays open, in case it was not ready for them.
+            lines.Add("while " & search & "> /dev/null; do " & search & keys.Replace("key ", "key --window %1 ") & "; sleep 1; done")
         Next
         Directory.CreateDirectory(TestFolder)
         File.WriteAllText(script, String.Join(vbLf, lines) & vbLf)

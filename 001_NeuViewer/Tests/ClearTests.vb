@@ -6,7 +6,7 @@ Public Class ClearTests
         Dim form = Browser.StartOn(first, "/user", "bob", "/password", "pw")
         Browser.Go(form, Browser.PageFile("second.html", "Second", "2"))
 
-        Dim answer = Browser.Answer("Clear", "Return")
+        Dim answer = Browser.Answer("Clear", "y")
         form.ButtonClear.PerformClick()
         answer.WaitForExit()
         Assert.Equal("", form.ComboBoxAddress.Text)

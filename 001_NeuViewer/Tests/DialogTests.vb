@@ -17,7 +17,7 @@ Public Class DialogTests
         Dim address = Browser.PageFile("save.html", "Save Page", "s")
         Dim form = Browser.StartOn(address)
         Browser.Started(1)
-        Dim answer = Browser.Answers({"Save Shortcut", "key Return", "NeuViewer Shortcut", "type mypage\n",
+        Dim answer = Browser.Answers({"Save Shortcut", "key y", "NeuViewer Shortcut", "type mypage\n",
                                       "Save Web Page", "key n", "Print Web Page", "key n"})
         Dim onMouseClick = GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         onMouseClick.Invoke(form.ButtonPrint, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})

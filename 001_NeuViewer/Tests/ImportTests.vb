@@ -2,16 +2,15 @@ Public Class ImportTests
 
     <Fact>
     Public Sub AShallowSearchFiltersTheNewestAndADeepOneCollectsMatches()
-        Dim log As New Text.StringBuilder("Log" & vbCrLf)
+        Dim log As New Text.StringBuilder()
         For Each address In Enumerable.Range(0, 10).Select(Function(n) "http://old.example/" & n).Concat(Enumerable.Range(0, 45).Select(Function(n) "http://new.example/" & n))
             log.Append("12/01/2026 10:00:00" & vbTab & "Location: Document Completed, Value: " & address & ", Action: Completed, New Window: No" & vbCrLf)
         Next
         Dim form = Browser.StartOn("about:blank")
-        Dim logFile As String = Path.Combine(Browser.TestFolder, "importlog.txt")
-        File.WriteAllText(logFile, log.ToString())
+        File.AppendAllText(Path.Combine(Browser.DataFolder, "neuviewer_log.txt"), log.ToString())
 
         Dim import = Function(filter As String, depth As String) As String()
-                         Dim answers As New List(Of String)({"Open", "type " & logFile & "\n", "Import Filter", If(filter = "", "key Return", "type " & filter & "\n")})
+                         Dim answers As New List(Of String)({"Open", "key Return", "Import Filter", If(filter = "", "key Return", "type " & filter & "\n")})
                          If filter <> "" Then answers.AddRange({"Search Depth", depth})
                          Dim answer = Browser.Answers(answers.ToArray())
                          form.ButtonImport.PerformClick()
