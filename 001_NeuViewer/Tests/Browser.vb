@@ -53,7 +53,8 @@ Module Browser
 
     ''' <summary>
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
-    ''' "type" takes the rest of the words as text and a "\n" ending them presses Return.
+    ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
+    ''' "click OK" clicks its OK button.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -63,6 +64,10 @@ Module Browser
             Dim search As String = "xdotool search --onlyvisible --name '^" & If(titlesAndWords(i) = "", "OK", titlesAndWords(i)) & "$' "
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
+            If words = "click OK" Then
+                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^OK$' sleep 1 mousemove --window %1 5 5 click 1")
+                Continue For
+            End If
             If words.StartsWith("type ") Then
                 lines.Add("timeout 30 " & search.Replace("search ", "search --sync ") & "sleep 1 type --window %1 '" & words.Substring(5).Replace("\n", "") & "'")
                 keys = "key Return"

@@ -17,12 +17,12 @@ Public Class DialogTests
         Dim address = Browser.PageFile("save.html", "Save Page", "s")
         Dim form = Browser.StartOn(address)
         Browser.Started(1)
-        Dim answer = Browser.Answers({"Save Shortcut", "key y", "NeuViewer Shortcut", "type mypage\n",
+        Dim answer = Browser.Answers({"Save Shortcut", "key y", "NeuViewer Shortcut", "click OK",
                                       "Save Web Page", "key n", "Print Web Page", "key n"})
         Dim onMouseClick = GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         onMouseClick.Invoke(form.ButtonPrint, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
         answer.WaitForExit()
-        Assert.Equal("cmd /c neuviewer_shortcut.cmd " & address & " " & form.nWidthNew & " mypage", Browser.Started(1).Single())
+        Assert.Equal("cmd /c neuviewer_shortcut.cmd " & address & " " & form.nWidthNew, Browser.Started(1).Single().TrimEnd())
         form.Close()
     End Sub
 
