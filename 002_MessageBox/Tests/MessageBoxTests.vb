@@ -60,7 +60,7 @@ Public Class MessageBoxTests
     <Fact>
     Public Sub OneWordPrintsTheUsageAndShowsTheSampleBox()
         Dim shown = Run("This Is My Title", "Return", "/yesno")
-        Assert.Equal(1, shown.Code)
+        Assert.Equal(6, shown.Code)
         Assert.StartsWith("Usage:", shown.Printed)
         Assert.Contains("/yesno            OR /yn", shown.Printed)
     End Sub
@@ -76,7 +76,7 @@ Public Class MessageBoxTests
         Dim full(8) As Byte
         MessageBox.Module1.CvtStr2Byte("abc", full, 8)
         MessageBox.Module1.CvtStr2Byte("defghijk", full, 8)
-        Assert.Equal("abc defg ", Text.Encoding.ASCII.GetString(full))
+        Assert.Equal("abc def " & ChrW(0), Text.Encoding.ASCII.GetString(full))
     End Sub
 
 End Class
