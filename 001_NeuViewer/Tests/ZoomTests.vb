@@ -33,6 +33,14 @@ Public Class ZoomTests
         onScroll.Invoke(form.TrackBarZoomVerticalMini, {EventArgs.Empty})
         Assert.Equal(CInt(H), form.nHeightNew)
         Assert.Equal(CInt(W), form.nWidthNew)
+
+        ' Without Sync each axis keeps to itself.
+        form.CheckBoxSync.Checked = False
+        form.TextBoxZoomHorizontal.Text = CInt(2 * W).ToString()
+        form.TextBoxZoomVertical.Text = CInt(H / 2).ToString()
+        Assert.Equal(CInt(2 * W), form.nWidthNew)
+        Assert.Equal(60, form.TrackBarZoomHorizontal.Value)
+        Assert.Equal(75, form.TrackBarZoomVertical.Value)
         form.Close()
     End Sub
 

@@ -98,7 +98,7 @@ Partial Public Class Form1
 
         ' Any error jumps to L0, so the guard flag is always cleared on the way out.
         On Error GoTo L0
-        Form.bZoomNoSync = False
+        Form.bZoomNoSync = Not Form.CheckBoxSync.Checked
         If bTextBoxZoomChanged Then
             If bZoomHorizontal Then
                 ' Horizontal
