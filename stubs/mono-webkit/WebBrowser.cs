@@ -44,13 +44,18 @@ namespace Mono.WebKit
         public INavigation Navigation { get { return this; } }
 
         // Starts a load: the status and LoadStarted at once, the page itself later, from the
-        // message loop, under its address as a URI writes it (a space as %20).
+        // message loop, under its address as a URI writes it (a space as %20). An address that is
+        // no URI is not loaded: its error page stands at about:blank, since Mono's WebBrowser
+        // makes a Uri of every address an engine reports.
         public void Go(string url)
         {
-            StatusChanged?.Invoke(this, new StatusChangedEventArgs(url, 0));
-            LoadStarted?.Invoke(this, new LoadStartedEventArgs(url, ""));
+            string html = Fetch(url);
             Uri address;
-            Show(Uri.TryCreate(url, UriKind.Absolute, out address) ? address.AbsoluteUri : url, Fetch(url));
+            if (!Uri.TryCreate(url, UriKind.Absolute, out address))
+                address = new Uri("about:blank");
+            StatusChanged?.Invoke(this, new StatusChangedEventArgs(address.OriginalString, 0));
+            LoadStarted?.Invoke(this, new LoadStartedEventArgs(address.OriginalString, ""));
+            Show(address.AbsoluteUri, html);
         }
 
         public void Go(string url, LoadFlags flags) { Go(url); }
