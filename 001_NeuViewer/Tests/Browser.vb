@@ -60,8 +60,9 @@ Module Browser
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
         Dim lines As New List(Of String)
         For i As Integer = 0 To titlesAndWords.Length - 1 Step 2
-            ' A box with no title is found by its OK button.
-            Dim search As String = "xdotool search --onlyvisible --name '^" & If(titlesAndWords(i) = "", "OK", titlesAndWords(i)) & "$' "
+            ' A box with no title is found by its OK button; any other among the top windows only,
+            ' as the Open dialog has an Open button too.
+            Dim search As String = If(titlesAndWords(i) = "", "xdotool search --onlyvisible --name '^OK$' ", "xdotool search --maxdepth 1 --onlyvisible --name '^" & titlesAndWords(i) & "$' ")
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
             If words = "click OK" Then
