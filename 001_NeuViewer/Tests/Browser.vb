@@ -54,19 +54,18 @@ Module Browser
     ''' <summary>
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
     ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
-    ''' "click OK" clicks its OK button.
+    ''' "click NAME" clicks its button of that name.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
         Dim lines As New List(Of String)
         For i As Integer = 0 To titlesAndWords.Length - 1 Step 2
-            ' A box with no title is found by its OK button; any other among the top windows only,
-            ' as the Open dialog has an Open button too.
-            Dim search As String = If(titlesAndWords(i) = "", "xdotool search --onlyvisible --name '^OK$' ", "xdotool search --maxdepth 1 --onlyvisible --name '^" & titlesAndWords(i) & "$' ")
+            ' A box with no title is found by its OK button.
+            Dim search As String = "xdotool search --onlyvisible --name '^" & If(titlesAndWords(i) = "", "OK", titlesAndWords(i)) & "$' "
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
-            If words = "click OK" Then
-                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^OK$' sleep 1 mousemove --window %1 5 5 click 1")
+            If words.StartsWith("click ") Then
+                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1 mousemove --window %1 5 5 click 1")
                 Continue For
             End If
             If words.StartsWith("type ") Then

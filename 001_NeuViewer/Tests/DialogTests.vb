@@ -47,7 +47,8 @@ Public Class DialogTests
     <Fact>
     Public Sub AnErrorPageOffersASearchOfTheChosenKindOnce()
         Dim form = Browser.StartOn("about:blank")
-        Dim answer = Browser.Answer("Google It \?", "alt+i")
+        ' Clicked, not alt+i: the window closes on the i, so the Alt release would never arrive.
+        Dim answer = Browser.Answers({"Google It \?", "click &Images"})
         Browser.Go(form, "127.0.0.1:9/lost")
         answer.WaitForExit()
         Assert.True(Browser.Pump(Function() form.WebBrowser1.Url.ToString().StartsWith("http://www.google.com/imghp?")))
