@@ -54,7 +54,7 @@ Module Browser
     ''' <summary>
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
     ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
-    ''' "click NAME" clicks its button of that name.
+    ''' "click NAME" clicks its button of that name and puts the pointer back.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -65,7 +65,7 @@ Module Browser
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
             If words.StartsWith("click ") Then
-                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1 mousemove --window %1 5 5 click 1")
+                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1 mousemove --window %1 5 5 click 1 mousemove restore")
                 Continue For
             End If
             If words.StartsWith("type ") Then

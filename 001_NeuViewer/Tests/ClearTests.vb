@@ -8,8 +8,9 @@ Public Class ClearTests
 
         Dim answer = Browser.Answer("Clear", "y")
         form.ButtonClear.PerformClick()
-        answer.WaitForExit()
+        ' Read at once: the reload that arrives afterwards writes the address back.
         Assert.Equal("", form.ComboBoxAddress.Text)
+        answer.WaitForExit()
         Assert.Equal(2, form.strPageArray.Count)
 
         form.TextBoxZoomHorizontal.Text = "300"
