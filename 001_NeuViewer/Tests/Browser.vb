@@ -24,10 +24,6 @@ Module Browser
         commandLine.AddRange(words)
         Dim form As NeuViewer.Form1 = NeuViewer.Begin.CreateForm(commandLine.ToArray())
         form.strApplicationFolder = ProgramFolder
-        ' Away from the pointer, which rests in the middle of the screen: resting on the form
-        ' starts an import.
-        form.StartPosition = FormStartPosition.Manual
-        form.Location = New Drawing.Point(700, 550)
         form.Show()
         Return form
     End Function

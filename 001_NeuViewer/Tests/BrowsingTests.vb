@@ -82,6 +82,12 @@ Public Class BrowsingTests
 
         form.ButtonDiminish.PerformClick()
         Assert.Equal(first.Substring(0, first.LastIndexOf("/")), form.ComboBoxAddress.Text)
+
+        ' A page pushed without the tail flag is added, and the index stays on the entry before it.
+        form.strURL = "http://example.com/kept"
+        form.PagePush(form, False, 1)
+        Assert.Equal("http://example.com/kept", form.strPageArray(form.strPageArray.Count - 1))
+        Assert.Equal(form.strPageArray.Count - 2, form.nPageCurr)
         form.Close()
     End Sub
 

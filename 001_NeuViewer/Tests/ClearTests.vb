@@ -10,6 +10,7 @@ Public Class ClearTests
         form.ButtonClear.PerformClick()
         ' Read at once: the reload that arrives afterwards writes the address back.
         Assert.Equal("", form.ComboBoxAddress.Text)
+        Assert.True(form.WebBrowser1.AllowNavigation)
         answer.WaitForExit()
         Assert.Equal(2, form.strPageArray.Count)
 

@@ -9,6 +9,15 @@ Public Class DialogTests
         answer.WaitForExit()
         Assert.True(Browser.Pump(Function() form.Text.Contains("Browse Page")))
         Assert.Contains("Location: Browse Selection, Value: " & New Uri(address).LocalPath, File.ReadAllText(Path.Combine(Browser.DataFolder, "neuviewer_log.txt")))
+
+        ' Cancel keeps the page and its address.
+        Dim shownAddress = form.ComboBoxAddress.Text
+        answer = Browser.Answers({"Open", "click Cancel"})
+        form.ButtonBrowse.PerformClick()
+        answer.WaitForExit()
+        Browser.Pump(Function() False, 1)
+        Assert.Equal(shownAddress, form.ComboBoxAddress.Text)
+        Assert.Contains("Browse Page", form.Text)
         form.Close()
     End Sub
 

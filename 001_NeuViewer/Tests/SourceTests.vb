@@ -38,6 +38,10 @@ Public Class SourceTests
         Assert.Equal(address, form.ComboBoxAddress.Text)
 
         form.ButtonSource.PerformClick()
+        ' Resting the pointer on the form is no click.
+        Dim shown = form.RichTextBoxSource.Text
+        GetType(Control).GetMethod("OnMouseHover", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {EventArgs.Empty})
+        Assert.Equal(shown, form.RichTextBoxSource.Text)
         form.ButtonImport.PerformClick()
         Assert.Contains("<body><div align=""center"">" & vbLf & "<p>new</p></div>" & vbLf & "</body>", form.RichTextBoxSource.Text.Replace(vbCr, ""))
         form.Close()

@@ -6,7 +6,7 @@ Public Class ZoomTests
         Dim W As Double = form.nWidth, H As Double = form.nHeight
 
         form.TextBoxZoomHorizontal.Text = CInt(2 * W).ToString()
-        Assert.Equal(60, form.TrackBarZoomHorizontal.Value)
+        Assert.Equal(61, form.TrackBarZoomHorizontal.Value)
         Assert.Equal(39, form.TrackBarZoomVertical.Value)
         Assert.Equal(CInt(2 * H).ToString(), form.TextBoxZoomVertical.Text)
 
@@ -39,7 +39,7 @@ Public Class ZoomTests
         form.TextBoxZoomHorizontal.Text = CInt(2 * W).ToString()
         form.TextBoxZoomVertical.Text = CInt(H / 2).ToString()
         Assert.Equal(CInt(2 * W), form.nWidthNew)
-        Assert.Equal(60, form.TrackBarZoomHorizontal.Value)
+        Assert.Equal(61, form.TrackBarZoomHorizontal.Value)
         Assert.Equal(75, form.TrackBarZoomVertical.Value)
         form.Close()
     End Sub
@@ -56,6 +56,11 @@ Public Class ZoomTests
         form.TextBoxZoomHorizontal.Text = "wide"
         Assert.Equal("400", form.TextBoxZoomHorizontal.Text)
         Assert.Equal(400, form.nWidthNew)
+
+        ' Past the slider's end the slider stops at 100 and the zoom is still applied.
+        form.TextBoxZoomHorizontal.Text = CInt(7 * form.nWidth).ToString()
+        Assert.Equal(100, form.TrackBarZoomHorizontal.Value)
+        Assert.Equal(700, form.nZoomW)
         form.Close()
     End Sub
 

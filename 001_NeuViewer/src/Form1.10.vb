@@ -16,9 +16,7 @@ Partial Public Class Form1
             Return
         End If
 
-        Dim i As Int32
-        Dim strChar As Char
-        Dim byteChar As Byte
+        Dim bytesHold As Byte()
 
         Dim now = DateAndTime.Now
 
@@ -53,16 +51,9 @@ Partial Public Class Form1
                 End Try
             End Try
 
-            ' Each character is written as a single byte. Characters above code 255 make
-            ' Convert.ToByte throw, and that character is skipped.
-            For i = 0 To strHold.Length
-                Try
-                    strChar = strHold.Substring(i, 1).Single
-                    byteChar = Convert.ToByte(strChar)
-                    f.WriteByte(byteChar)
-                Catch ex As Exception
-                End Try
-            Next
+            ' The line is written as UTF-8, the encoding the import reads the log in.
+            bytesHold = System.Text.Encoding.UTF8.GetBytes(strHold)
+            f.Write(bytesHold, 0, bytesHold.Length)
             f.Flush()
             f.Close()
 
@@ -76,14 +67,8 @@ Partial Public Class Form1
             End Try
 
 
-            For i = 0 To strHold.Length
-                Try
-                    strChar = strHold.Substring(i, 1).Single
-                    byteChar = Convert.ToByte(strChar)
-                    f.WriteByte(byteChar)
-                Catch ex As Exception
-                End Try
-            Next
+            bytesHold = System.Text.Encoding.UTF8.GetBytes(strHold)
+            f.Write(bytesHold, 0, bytesHold.Length)
             f.Flush()
             f.Close()
 

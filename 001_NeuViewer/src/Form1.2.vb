@@ -20,7 +20,8 @@ Partial Public Class Form1
     Public WithEvents TextBoxOffsetVertical As System.Windows.Forms.TextBox
 
     ''' <summary>
-    ''' Any error jumps to L0 and leaves the sub without running the lines after the failing call.
+    ''' Any error jumps to L0, which clears the busy flag and leaves the sub without running the
+    ''' other lines after the failing call.
     ''' </summary>
     Public Sub worker_Navigate()
         On Error GoTo L0
@@ -30,8 +31,8 @@ Partial Public Class Form1
         Me.completed_Navigate = 1
         Me.WebBrowser1.Navigate(Me.URL_Navigate)
         Me.WebBrowser1.Refresh()
-        Me.completed_Navigate = 0
 L0:
+        Me.completed_Navigate = 0
     End Sub
 
     Public Sub worker_NewWindow()

@@ -16,7 +16,7 @@ Partial Public Class Form1
         If isLock Then
             ComboBoxAddress.Enabled = False
             ' This address is restored by Go_Proc on every navigation while the form is locked.
-            strURLLock = ComboBoxAddress.Text
+            strURLLock = strURL
             ButtonBrowse.Enabled = False
         End If
         If (Begin.Form.isDisable = True) Then
@@ -414,11 +414,12 @@ cleanup:
 cleanup:
     End Sub
 
+    ' The timers call these on a pool thread; the buttons are painted on the form's own thread.
     Public Shared Sub DelayComplete()
-        Begin.Form.FirewallOpReadFile(Begin.Form)
+        Begin.Form.BeginInvoke(New MethodInvoker(Sub() Begin.Form.FirewallOpReadFile(Begin.Form)))
     End Sub
     Public Shared Sub DelayFirewallComplete()
-        Begin.Form.FirewallOpReadFile(Begin.Form)
+        Begin.Form.BeginInvoke(New MethodInvoker(Sub() Begin.Form.FirewallOpReadFile(Begin.Form)))
     End Sub
 
     ''' <summary>
@@ -676,11 +677,7 @@ cleanup:
 
     End Sub
 
-    ''' <summary>
-    ''' Also handles the form's MouseHover, so resting the pointer on the form runs the same Import,
-    ''' Wait and Center logic as a click.
-    ''' </summary>
-    Public Sub ButtonImport_Click(sender As System.Object, e As System.EventArgs) Handles ButtonImport.Click, Me.MouseHover
+    Public Sub ButtonImport_Click(sender As System.Object, e As System.EventArgs) Handles ButtonImport.Click
         WebBrowser1.AllowNavigation = False
         Dim strSource As String
         '''' Start of Standard Import

@@ -462,7 +462,7 @@ EndProc:
                 Form.Text = strNewTitle
             End If
         End Try
-        If Form.Text.IndexOf("%20") > -1 Then Form.Text.Replace("%20", " ")
+        If Form.Text.IndexOf("%20") > -1 Then Form.Text = Form.Text.Replace("%20", " ")
     End Sub
 
     ''' <summary>
@@ -492,6 +492,7 @@ EndProc:
                 ' Form2 is modal. The choice it makes is read afterwards from GoogleSearchOk.txt
                 ' in the application data folder.
                 frmDialog_b.ShowDialog()
+                frmDialog_b.Dispose()
 
                 If FileIO.FileSystem.FileExists(path_a) Then
                     Dim strLastContent As String = "Search Text"

@@ -3,13 +3,14 @@ Partial Public Class Form1
 
     Public Sub ClearProc(ByRef Form As Form1, ByVal bClearControls As Boolean)
         ' Any page load is stopped before the prompt, so the page cannot change while the user
-        ' decides.
+        ' decides; navigation is allowed again once the user has answered.
         WebBrowser1.AllowNavigation = False
         WebBrowser1.Stop()
 
         ' The answer is only used when bClearControls is True; otherwise the history is cleared
         ' whichever button is clicked.
         Dim dr As DialogResult = MessageBox.Show("Just Clear Address Bar ?  ( Click No for Advanced Clear )", "Clear", MessageBoxButtons.YesNo)
+        WebBrowser1.AllowNavigation = True
         If bClearControls = True Then
             If dr = DialogResult.Yes Then
                 Form.ComboBoxAddress.Text = ""
@@ -193,11 +194,11 @@ Partial Public Class Form1
     End Sub
 
     Public Sub PagePush(ByRef Form As Form1, ByVal bTail As Boolean)
-        PagePush(Form, True, 1)
+        PagePush(Form, bTail, 1)
     End Sub
 
     Public Sub PagePush(ByRef Form As Form1, ByVal bTail As Boolean, ByVal loc As Integer)
-        PagePush(Form, True, loc, Form.strURL)
+        PagePush(Form, bTail, loc, Form.strURL)
     End Sub
 
     Public Sub PagePush(ByRef Form As Form1, ByVal bTail As Boolean, ByVal loc As Integer, ByRef strURLSpecial As String)
@@ -349,7 +350,7 @@ Partial Public Class Form1
     End Sub
 
     Public Sub StartNewWindow(ByRef Form As Form1, ByVal nBrowser As Integer, ByVal bStartWindowWithFallBack As Boolean)
-        StartNewWindow(Form, nBrowser, False, False)
+        StartNewWindow(Form, nBrowser, bStartWindowWithFallBack, False)
     End Sub
 
 End Class

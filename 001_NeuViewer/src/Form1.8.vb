@@ -40,10 +40,10 @@ Partial Public Class Form1
                  String.Compare(strPreviousReturn, "/zoom_w") = 0 Or String.Compare(strPreviousReturn, "/zoom_W") = 0 Or String.Compare(strPreviousReturn, "/Zoom_W") = 0 Or String.Compare(strPreviousReturn, "/Zoom_w") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_W") = 0 Or _
                  String.Compare(strPreviousReturn, "/zoom_width") = 0 Or String.Compare(strPreviousReturn, "/zoom_Width") = 0 Or String.Compare(strPreviousReturn, "/Zoom_width") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Width") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_WIDTH") = 0 Or _
                  String.Compare(strPreviousReturn, "/zoom_horizontal") = 0 Or String.Compare(strPreviousReturn, "/Zoom_horizontal") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Horizontal") = 0 Or String.Compare(strPreviousReturn, "/zoom_Horizontal") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_HORIZONTAL") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_HORIZ") = 0)) Or _
-                String.Compare(strCmdLine, "/disable") = 0 Or String.Compare(strCmdLine, "/Disable") = 0 Or String.Compare(strCmdLine, "/DISABLE") = 0 Or _
-                String.Compare(strCmdLine, "/disables") = 0 Or String.Compare(strCmdLine, "/Disables") = 0 Or String.Compare(strCmdLine, "/DISABLES") = 0 Or _
-                String.Compare(strCmdLine, "/D") = 0 Or String.Compare(strCmdLine, "/d") = 0 Then
+                 String.Compare(strPreviousReturn, "/zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_HORIZ") = 0 Or _
+                 String.Compare(strPreviousReturn, "/disable") = 0 Or String.Compare(strPreviousReturn, "/Disable") = 0 Or String.Compare(strPreviousReturn, "/DISABLE") = 0 Or _
+                 String.Compare(strPreviousReturn, "/disables") = 0 Or String.Compare(strPreviousReturn, "/Disables") = 0 Or String.Compare(strPreviousReturn, "/DISABLES") = 0 Or _
+                 String.Compare(strPreviousReturn, "/D") = 0 Or String.Compare(strPreviousReturn, "/d") = 0)) Then
                 strParams = strParams & strCmdLine & " "
             End If
             If String.Compare(strCmdLine, "/access") = 0 Or String.Compare(strCmdLine, "/Access") = 0 Or String.Compare(strCmdLine, "/ACCESS") = 0 Or String.Compare(strCmdLine, "/acc") = 0 Or String.Compare(strCmdLine, "/Acc") = 0 Or String.Compare(strCmdLine, "/ACC") = 0 Or _
@@ -80,7 +80,8 @@ Partial Public Class Form1
             strReturn = Form.strURL.Trim()
         End If
 
-        strParams = strParams & " """ & strReturn & """"
+        ' A quote in the address is written as %22, so it cannot end the quoted argument.
+        strParams = strParams & " """ & Replace(strReturn, """", "%22") & """"
 
         strParams = strParams.Trim()
 
@@ -146,7 +147,7 @@ ErrorHandler:
                 strShortcutName = Replace(strShortcutName, strUnsafe, "")
             Next
             strScriptFile = "neuviewer_shortcut.cmd"
-            strCommandLine = "/c " & strScriptFile & " " & """" & Replace(Begin.Form.strURL, """", "") & """ """ & System.Convert.ToInt32(nShortcutZoom).ToString & """ " & strShortcutName
+            strCommandLine = "/c " & strScriptFile & " " & """" & Replace(strTargetURL, """", "") & """ """ & System.Convert.ToInt32(nShortcutZoom).ToString & """ " & strShortcutName
 
             System.Diagnostics.Process.Start(System.Environment.GetEnvironmentVariable("ComSpec"), strCommandLine)
 
@@ -233,6 +234,7 @@ ErrorHandler:
         WebBrowser1.AllowNavigation = True
         WebBrowser1.Stop()
         dr = OpenFileDialog1.ShowDialog
+        If dr <> DialogResult.OK Then Exit Sub
         strURL = OpenFileDialog1.FileName
         ComboBoxAddress.Text = strURL.Trim()
         WebBrowser1.Navigate(ComboBoxAddress.Text.Trim)

@@ -114,11 +114,15 @@ Partial Public Class Form1
                 If nZoomDisplayWidthMultiplier > 10.0 Then
                     nZoomDisplayWidthMultiplier = 10.0
                 End If
-                ' Slider 50 is multiplier 1. Above 1, each whole step of multiplier adds 10
-                ' positions here; below 1, the range 0..1 maps linearly onto 0..50. Multiplier 2
-                ' gives 60 and 0.5 gives 25, and Convert.ToInt32 rounds half to even.
+                ' Slider 50 is multiplier 1. Above 1, each whole step of multiplier adds 11.1
+                ' positions, as on the other paths, with the offset capped at 50; below 1, the range
+                ' 0..1 maps linearly onto 0..50. Multiplier 2 gives 61 and 0.5 gives 25, and
+                ' Convert.ToInt32 rounds half to even.
                 If nZoomDisplayWidthMultiplier > 1 Then
-                    nZoomDisplayWidth = (nZoomDisplayWidthMultiplier - 1) * 10.0
+                    nZoomDisplayWidth = (nZoomDisplayWidthMultiplier - 1) * 11.1
+                    If nZoomDisplayWidth > 50.0 Then
+                        nZoomDisplayWidth = 50.0
+                    End If
                 Else
                     nZoomDisplayWidth = (nZoomDisplayWidthMultiplier - 1) * 50.0
                 End If
@@ -416,7 +420,9 @@ L0:
             End If
 
             ' bForce makes Zoom_Proc push the lowered nZoomHorizontal into the trackbar rather
-            ' than read the trackbar back.
+            ' than read the trackbar back. The guard of the Zoom_Proc that called this one is
+            ' lifted first, or the call would return at once.
+            Form.bZoomChange = False
             Zoom_Proc(Form, True, False, Form.bZoomCoarse, Form.bZoomWindowAdjust, True)
             If bWindowAdjust Then Form.Size = MemSize_New
 
@@ -448,6 +454,7 @@ L2:
             If Form.nZoomVertical < Form.nZoomDecr Then
                 Exit Sub
             End If
+            Form.bZoomChange = False
             Zoom_Proc(Form, False, False, Form.bZoomCoarse, Form.bZoomWindowAdjust, True)
             If bWindowAdjust Then Form.Size = MemSize_New
             Exit Sub

@@ -77,6 +77,17 @@ Public Class MessageBoxTests
         MessageBox.Module1.CvtStr2Byte("abc", full, 8)
         MessageBox.Module1.CvtStr2Byte("defghijk", full, 8)
         Assert.Equal("abc def " & ChrW(0), Text.Encoding.ASCII.GetString(full))
+
+        ' Under a double-byte code page a character takes its two bytes.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Try
+            Dim japanese(8) As Byte
+            MessageBox.Module1.CvtStr2Byte("T" & ChrW(&H3042) & "a", japanese, 8)
+            Assert.Equal("T" & ChrW(&H3042) & "a ", Text.Encoding.GetEncoding(932).GetString(japanese).TrimEnd(ChrW(0)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
 End Class

@@ -377,18 +377,27 @@ Module Module1
             string_before_me = string_before_me + 1
         Loop
 
+        ' The word becomes one character a byte: a double-byte character, whose Asc lies outside
+        ' 0..255, gives its lead byte and then its trail byte.
+        Dim strWordBytes As String = ""
+        For Each string_item In strNewWord
+            If Asc(string_item) < 0 Or Asc(string_item) > 255 Then strWordBytes = strWordBytes & ChrW((Asc(string_item) >> 8) And 255)
+            strWordBytes = strWordBytes & ChrW(Asc(string_item) And 255)
+        Next
+        strNewWord = strWordBytes
+
         ' One slot is held back for the separator written after the word. Example: limit 256, 10
-        ' bytes already used, a 300-character word gives 245 characters at indexes 10 to 254 and a
+        ' bytes already used, a 300-character word gives 245 bytes at indexes 10 to 254 and a
         ' space at 255.
         string_max_len = Math.Min(strNewWord.Length, iMaxByteHolderLen - string_before_me - 1)
 
         For myCharIndex = string_before_me To string_before_me + string_max_len - 1
             string_item = strNewWord.Chars(k)
 
-            ' Asc gives the character's code in the current ANSI code page. The bytes are later
-            ' decoded under the chosen code page, which is how text typed under one code page is
-            ' shown in another language.
-            myByteIndex = Asc(string_item)
+            ' Each character holds a byte of the word in the current ANSI code page. The bytes are
+            ' later decoded under the chosen code page, which is how text typed under one code page
+            ' is shown in another language.
+            myByteIndex = AscW(string_item)
             byteArrayHolder.SetValue(myByteIndex, myCharIndex)
 
             k = k + 1
@@ -396,7 +405,7 @@ Module Module1
         ' After the loop, myCharIndex is one past the last byte written. A space separates this
         ' word from the next, except after a line break or tab, so those do not gain a leading
         ' space.
-        If (myCharIndex > 0 And byteArrayHolder.GetValue(myCharIndex - 1) <> CarriageReturn) And (byteArrayHolder.GetValue(myCharIndex - 1) <> LineFeed) And (byteArrayHolder.GetValue(myCharIndex - 1) <> myTabChar) Then
+        If (myCharIndex > 0 AndAlso byteArrayHolder.GetValue(myCharIndex - 1) <> CarriageReturn) AndAlso (byteArrayHolder.GetValue(myCharIndex - 1) <> LineFeed) AndAlso (byteArrayHolder.GetValue(myCharIndex - 1) <> myTabChar) Then
             byteArrayHolder.SetValue(ARABIC_SPACE_CODE, myCharIndex)
         End If
 
