@@ -50,7 +50,8 @@ Module Browser
     ''' <summary>
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
     ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
-    ''' "click NAME" clicks its button of that name and puts the pointer back.
+    ''' "click NAME" clicks its button of that name (the last window so named: a dialog may bear its
+    ''' button's name) and puts the pointer back.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -61,7 +62,8 @@ Module Browser
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
             If words.StartsWith("click ") Then
-                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1 mousemove --window %1 5 5 click 1 mousemove restore")
+                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1")
+                lines.Add("xdotool mousemove --window $(xdotool search --onlyvisible --name '^" & words.Substring(6) & "$' | tail -1) 5 5 click 1 mousemove restore")
                 Continue For
             End If
             If words.StartsWith("type ") Then

@@ -10,9 +10,8 @@ Public Class ImportTests
         File.AppendAllText(Path.Combine(Browser.DataFolder, "neuviewer_log.txt"), log.ToString())
 
         Dim import = Function(filter As String, depth As String) As String()
-                         ' The import takes the file named in the dialog whichever button closes it; the
-                         ' dialog's Return was sometimes lost, a click is not.
-                         Dim answers As New List(Of String)({"Open", "click Cancel", "Import Filter", If(filter = "", "key Return", "type " & filter & "\n")})
+                         ' The dialog's Return was sometimes lost, a click is not.
+                         Dim answers As New List(Of String)({"Open", "click Open", "Import Filter", If(filter = "", "key Return", "type " & filter & "\n")})
                          If filter <> "" Then answers.AddRange({"Search Depth", depth})
                          Dim answer = Browser.Answers(answers.ToArray())
                          form.ButtonImport.PerformClick()

@@ -43,9 +43,8 @@ Partial Public Class Form1
             If strImportFilter.Length > 0 Then
                 isPerformDeepSearchDialogResult = MessageBox.Show("Is a Shallow Search Good Enough ?  Otherwise, Click No for Deep Search", "Search Depth", MessageBoxButtons.YesNo)
             End If
-            ' The import runs whenever the file named in the dialog exists, whichever button
-            ' closed it.
-            If FileIO.FileSystem.FileExists(strImportFile) Then
+            ' The import runs when the dialog was closed with Open on a file that exists.
+            If dr = DialogResult.OK AndAlso FileIO.FileSystem.FileExists(strImportFile) Then
                 ' The worker thread reads these fields, so they are set before it starts.
                 worker_strImportFile = strImportFile
                 worker_strImportFilter = strImportFilter
