@@ -51,7 +51,7 @@ Module Browser
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
     ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
     ''' "click NAME" clicks its button of that name (the last window so named: a dialog may bear its
-    ''' button's name) and puts the pointer back.
+    ''' button's name).
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -63,7 +63,7 @@ Module Browser
             Dim keys As String = words
             If words.StartsWith("click ") Then
                 lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1")
-                lines.Add("xdotool mousemove --window $(xdotool search --onlyvisible --name '^" & words.Substring(6) & "$' | tail -1) 5 5 click 1 mousemove restore")
+                lines.Add("xdotool mousemove --window $(xdotool search --onlyvisible --name '^" & words.Substring(6) & "$' | tail -1) 5 5 click 1")
                 Continue For
             End If
             If words.StartsWith("type ") Then
