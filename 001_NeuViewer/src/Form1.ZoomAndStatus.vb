@@ -561,7 +561,7 @@ L1:
     End Sub
     Public Sub WriteStatus(ByRef Form As Form1, ByVal strStatus As String, ByVal loc As Integer, ByVal bAfter As Boolean, ByVal bNewWindow As Boolean)
 
-        ' 2.2 Writing to the Status Monitor - Status Bar
+        ' Writing to the Status Monitor - Status Bar
         Dim strZoom, strMessage, strVal, strAddress, strStatusCombo As String
         Dim line_old As String
         Dim i As Integer
