@@ -10,7 +10,6 @@ Partial Public Class Form1
     Public Sub ConvertAddress(ByRef Form As Form1, ByVal nRetrieveType As Integer)
         Try
 
-            Dim myException As Exception = Nothing
             Dim nAtMail As Integer
             Dim strURL2 As String
             Dim nIndex As Integer
@@ -24,7 +23,7 @@ Partial Public Class Form1
             If nRetrieveType = 1 And Not Form.WebBrowser1.Url Is Nothing Then
                 ' OriginalString keeps the address as it was given to the Uri rather than its
                 ' normalised form.
-                Form.strURL = Form.WebBrowser1.Url.OriginalString.ToString.Trim
+                Form.strURL = Form.WebBrowser1.Url.OriginalString.Trim
                 Form.ComboBoxAddress.Text = ""
             ElseIf nRetrieveType = 2 And Form.WebBrowser1.StatusText <> Nothing Then
                 Form.strURL = Form.WebBrowser1.StatusText.Trim

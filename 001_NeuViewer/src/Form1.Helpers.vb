@@ -13,19 +13,13 @@ Imports Microsoft.Win32
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private a As String
-    Private c As Integer
-    Private d As String
-
     Public Sub ImportURLAddrProc(ByRef Form As Form1, strArrayAddr As ArrayList)
         bKillSearch = False
         Dim isPerformDeepSearchDialogResult As Object = DialogResult.Yes
-        Dim index As Integer = 0
         Dim ofd As New OpenFileDialog
         Dim dr As DialogResult
         Dim strImportFile As String = strApplicationDataFolder & "\neuviewer_log.txt"
         Dim strImportFilter As String = String.Empty
-        Dim dummy As Object = -1
         If ButtonImport.Text.Trim = "Wait" Then
             Try
                 worker_strTitleHold = Form.Text.Trim

@@ -67,7 +67,7 @@ Partial Public Class Form1
                 ' a message.
                 strFile = strApplicationFolder & "\" & "cacheclear.cmd"
                 args = "/c """ + strFile + """"
-                System.Diagnostics.Process.Start(CType(System.Environment.GetEnvironmentVariable("ComSpec"), String), args)
+                System.Diagnostics.Process.Start(System.Environment.GetEnvironmentVariable("ComSpec"), args)
             Catch ex As Exception
                 MessageBox.Show("Unable to Spawn Cache Clear.")
             End Try

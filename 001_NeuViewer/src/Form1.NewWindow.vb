@@ -98,19 +98,14 @@ Partial Public Class Form1
     End Sub
 
     Public Sub StartProcess(ByRef Form As Form1, ByVal strProgram As String, ByVal strParams As String, ByVal nBrowser As Integer)
-        Dim strTargetParam As String
-        Dim strCommandLine As String = String.Empty
-
         On Error GoTo ErrorHandler
 
-        strCommandLine = strProgram
-        strTargetParam = strParams
-        System.Diagnostics.Process.Start(strCommandLine, strTargetParam)
+        System.Diagnostics.Process.Start(strProgram, strParams)
 
         Exit Sub
 
 ErrorHandler:
-        MessageBox.Show("Unable to start Your Alternate Browser." & vbCrLf & vbCrLf & "Please confirm its proper installation having its executable expected at: " & vbCrLf & vbCrLf & strCommandLine)
+        MessageBox.Show("Unable to start Your Alternate Browser." & vbCrLf & vbCrLf & "Please confirm its proper installation having its executable expected at: " & vbCrLf & vbCrLf & strProgram)
 
     End Sub
     Public Sub ButtonPrint_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ButtonPrint.MouseClick
@@ -147,7 +142,7 @@ ErrorHandler:
                 strShortcutName = Replace(strShortcutName, strUnsafe, "")
             Next
             strScriptFile = "neuviewer_shortcut.cmd"
-            strCommandLine = "/c " & strScriptFile & " " & """" & Replace(strTargetURL, """", "") & """ """ & System.Convert.ToInt32(nShortcutZoom).ToString & """ " & strShortcutName
+            strCommandLine = "/c " & strScriptFile & " " & """" & Replace(strTargetURL, """", "") & """ """ & nShortcutZoom.ToString & """ " & strShortcutName
 
             System.Diagnostics.Process.Start(System.Environment.GetEnvironmentVariable("ComSpec"), strCommandLine)
 
@@ -156,18 +151,14 @@ ErrorHandler:
     End Sub
     Public Sub ButtonFallBackIE_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim strBrowserName As String
-        Dim strFallBackValue As String
         Dim strSnippetToWriteToFile As String
-        Dim nCtr As Object
         If Not Begin.Form.nFallBackHold = Begin.Form.nFallBack Then
-            nCtr = 0
             Begin.Form.nFallBackHold = Begin.Form.nFallBack
         Else
             If nButtonFallBackIEClicked > 0 Then
                 Exit Sub
             End If
         End If
-        nCtr = 0
         ConvertAddress(Me, 3)
 
         If Begin.Form.nFallBack = 1 Then
@@ -180,7 +171,6 @@ ErrorHandler:
             strBrowserName = "Google Chrome"
         End If
 
-        strFallBackValue = nFallBack.ToString
         strSnippetToWriteToFile = "Value: " & Begin.Form.strURL.Trim & ", Fall Back Browser Type: " & strBrowserName & ", Internal Browser Value: " & nFallBack.ToString
         If Begin.Form.nFallBack > 0 Then
             Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(strApplicationDataFolder & "\neuviewer_browser_fallback_param.txt", Begin.Form.nFallBack.ToString, False)
@@ -220,7 +210,7 @@ ErrorHandler:
             Form.strURL = "file:///" & Form.strURL.Trim
         End If
 
-        Form.strURL = Form.strURL.Replace("\"c.ToString, "/")
+        Form.strURL = Form.strURL.Replace("\", "/")
         Form.ComboBoxAddress.Text = Form.strURL.Trim
 
     End Sub
@@ -289,7 +279,6 @@ ErrorHandler:
             Call Zoom_Proc(Me, True, True, bZoomCoarse, bZoomWindowAdjust)
             bZoomChangeHorizontal = False
             bZoomChange = False
-            ex = Nothing
             Begin.Form.bZoomChange = False
         Finally
             If Not Begin.Form.nWidthHold = Begin.Form.nWidthNew Then

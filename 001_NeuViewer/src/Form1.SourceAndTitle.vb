@@ -488,7 +488,7 @@ EndProc:
                 bGoogleSearch = True
                 Form.Text = "Would You Like To Google It ? - The Web page You requested is unavailable."
                 WebBrowser1.Document.Title = Form.Text.Trim
-                WebBrowser1.Document.Body.InnerText = "Your web page cannot be displayed." & vbCrLf & vbCrLf & "You may desire to confirm that you have entered a working URL address" & vbCrLf & "and that you have an internet connection.".ToString
+                WebBrowser1.Document.Body.InnerText = "Your web page cannot be displayed." & vbCrLf & vbCrLf & "You may desire to confirm that you have entered a working URL address" & vbCrLf & "and that you have an internet connection."
                 ' Form2 is modal. The choice it makes is read afterwards from GoogleSearchOk.txt
                 ' in the application data folder.
                 frmDialog_b.ShowDialog()

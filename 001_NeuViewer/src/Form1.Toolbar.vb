@@ -552,7 +552,7 @@ cleanup:
         strArrayAddr.Clear()
         AddressHold = ""
 
-        strImportFile = CStr(FileSystem.ReadAllText(worker_strImportFile))
+        strImportFile = FileSystem.ReadAllText(worker_strImportFile)
         nImportOffset = nImportAddrOffset ' Last Logfile Position/Offset From Here
         Do While nImportOffset > 0
 

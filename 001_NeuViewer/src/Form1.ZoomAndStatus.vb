@@ -320,11 +320,8 @@ L0:
     Public Sub Zoom_Display_Proc(ByVal Form As Form1, ByVal nZoomDisplayWidth As Integer, ByVal nZoomDisplayHeight As Integer, ByVal nZoomDisplayWidthMultiplier As Double, ByVal nZoomDisplayHeightMultiplier As Double, ByVal bCoarse As Boolean, ByVal bWindowAdjust As Boolean)
 
         Dim MemSize_New As Size = New Size
-        Dim m_Memory As Matrix = New Matrix()
         MemSize_New.Width = nZoomDisplayWidth
         MemSize_New.Height = nZoomDisplayHeight
-        Dim RectDisp As System.Drawing.Rectangle = Form.WebBrowser1.DisplayRectangle
-        Dim DisplayFrame As RectangleF = New RectangleF
 
         Form.WebBrowser1.Size = Me.Size
         Form.Size = Me.Size
@@ -337,11 +334,11 @@ L0:
         ' turns it into 12.34, which is rounded below and scaled back to 120, so coarse zoom moves
         ' in 10 percent steps.
         If bCoarse Then
-            Form.dZoomW = Convert.ToDouble(Form.dZoomW) * Convert.ToDouble(10)
-            Form.dZoomH = Convert.ToDouble(Form.dZoomH) * Convert.ToDouble(10)
+            Form.dZoomW = Convert.ToDouble(Form.dZoomW) * 10
+            Form.dZoomH = Convert.ToDouble(Form.dZoomH) * 10
         Else
-            Form.dZoomW = Convert.ToDouble(Form.dZoomW) * Convert.ToDouble(100)
-            Form.dZoomH = Convert.ToDouble(Form.dZoomH) * Convert.ToDouble(100)
+            Form.dZoomW = Convert.ToDouble(Form.dZoomW) * 100
+            Form.dZoomH = Convert.ToDouble(Form.dZoomH) * 100
         End If
 
 
@@ -349,23 +346,23 @@ L0:
         Form.nZoomH = Convert.ToInt64(dZoomH)
 
         If bCoarse Then
-            Form.nZoomW = Convert.ToDouble(Form.nZoomW) * Convert.ToDouble(10)
-            Form.nZoomH = Convert.ToDouble(Form.nZoomH) * Convert.ToDouble(10)
+            Form.nZoomW = Convert.ToDouble(Form.nZoomW) * 10
+            Form.nZoomH = Convert.ToDouble(Form.nZoomH) * 10
         End If
 
         ' Clamps to 10..1000 percent, the same range Zoom_Action_Proc enforces.
-        If (Convert.ToDouble(Form.nZoomW) < Convert.ToDouble(10)) Then
+        If (Convert.ToDouble(Form.nZoomW) < 10) Then
             Form.nZoomW = 10
         End If
-        If (Convert.ToDouble(Form.nZoomH) < Convert.ToDouble(10)) Then
+        If (Convert.ToDouble(Form.nZoomH) < 10) Then
             Form.nZoomH = 10
         End If
 
-        If (Convert.ToDouble(Form.nZoomW) > Convert.ToDouble(1000)) Then
+        If (Convert.ToDouble(Form.nZoomW) > 1000) Then
             Form.nZoomW = 1000
         End If
 
-        If (Convert.ToDouble(Form.nZoomH) > Convert.ToDouble(1000)) Then
+        If (Convert.ToDouble(Form.nZoomH) > 1000) Then
             Form.nZoomH = 1000
         End If
 
@@ -503,7 +500,7 @@ L0:
         res = Me.WebBrowser1.ActiveXInstance
         ' This is a late-bound ExecWB on the control's ActiveX instance. OLECMDID_OPTICAL_ZOOM
         ' takes the zoom in percent, and DONTPROMPTUSER runs it without prompting the user.
-        res.ExecWB(Begin.Exec.OLECMDID_OPTICAL_ZOOM, Begin.ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, Convert.ToInt32(i.ToString()), Me.ZoomOut)
+        res.ExecWB(Begin.Exec.OLECMDID_OPTICAL_ZOOM, Begin.ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, i, Me.ZoomOut)
 
 L1:
         Me.completed_Zoom = 0
@@ -517,27 +514,20 @@ L1:
 
         Form.ZoomOut = Me.ZoomOut
         Form.bZoomChange = False
-        Dim bRes As Boolean
         If Form.isZoomHorizontal = True Then
             ' Horizontal
             Form.nWidthNew = Form.nWidthNewInit
             Form.TextBoxZoomHorizontal.Text = Form.nWidthNew.ToString()
-
-            bRes = True
 
         ElseIf Form.isZoomVertical = True Then
             ' Vertical
             Form.nHeightNew = Form.nHeightNewInit
             Form.TextBoxZoomVertical.Text = Form.nHeightNew.ToString()
 
-            bRes = True
-
         Else
 
             Form.nWidthNew = Convert.ToInt32(Form.nWidth)
             Form.TextBoxZoomHorizontal.Text = Form.nWidthNew.ToString()
-
-            bRes = True
 
         End If
 
@@ -562,7 +552,7 @@ L1:
     Public Sub WriteStatus(ByRef Form As Form1, ByVal strStatus As String, ByVal loc As Integer, ByVal bAfter As Boolean, ByVal bNewWindow As Boolean)
 
         ' Writing to the Status Monitor - Status Bar
-        Dim strZoom, strMessage, strVal, strAddress, strStatusCombo As String
+        Dim strMessage, strVal, strAddress, strStatusCombo As String
         Dim line_old As String
         Dim i As Integer
 
@@ -851,7 +841,7 @@ L1:
 
     Public Sub WriteKeystroke(ByVal Form As Form1, ByVal e_in As System.Windows.Forms.PreviewKeyDownEventArgs, ByVal loc As Integer)
 
-        Dim strByte, strKeyCode, strKeyData, strKeyValue, strMessage, strLoc As String
+        Dim strKeyCode, strKeyData, strKeyValue, strMessage, strLoc As String
         Dim strLocBrowser As String = "Browser"
         Dim strLocAddress As String = "Address"
 
@@ -874,7 +864,7 @@ L1:
     ''' </summary>
     Public Sub WriteZoom(ByVal Form As Form1, ByVal e_in As System.Windows.Forms.PreviewKeyDownEventArgs, ByVal loc As Integer)
 
-        Dim strByte, strKeyCode, strKeyData, strKeyValue, strMessage, strLoc As String
+        Dim strKeyCode, strKeyData, strKeyValue, strMessage, strLoc As String
         Dim strLocBrowser As String = "Browser"
         Dim strLocAddress As String = "Address"
 

@@ -18,18 +18,14 @@ Module Module1
         Dim i As Object
         Dim LastArg As Object
         Dim CodePageCnt As Object
-        Dim string_before_me As Object
         Dim CarriageReturn As Object
         Dim LineFeed As Object
         Dim myTabChar As Object
-        Dim INPUTNUM_OFFSET As Object
         Dim ArgNameIsValid As Boolean
         Dim FlagToBeginMessageParse As Boolean
-        Dim htmEncoder As Boolean
         Dim InputTypeIsOn As Boolean
         Dim MessageBoxEnc As System.Text.Encoding
         Dim result As Object
-        Dim ErrChk As Object
         Dim CodePage As Object
         Dim NewMessageBytes() As Byte
         Dim NewTitleBytes() As Byte
@@ -49,15 +45,12 @@ Module Module1
             i = 0
             NewButtonNum = 0
             LastArg = 0
-            string_before_me = 0
             CodePage = 0
             CarriageReturn = 13
             LineFeed = 10
             myTabChar = 9
-            INPUTNUM_OFFSET = 48
             FlagToBeginMessageParse = True
             ArgNameIsValid = True
-            htmEncoder = False
             InputTypeIsOn = False
             FirstArg = ""
             NewTitle = ""
@@ -282,12 +275,10 @@ Module Module1
                 ' current title or message like any other word.
                 If String.Compare(FirstArg, "/crlf") = 0 Or String.Compare(FirstArg, "\n") = 0 Or String.Compare(FirstArg, "\r") = 0 Or String.Compare(FirstArg, "/n") = 0 Or String.Compare(FirstArg, "/r") = 0 Or String.Compare(FirstArg, "_") = 0 Then
                     FirstArg = Chr(CarriageReturn) & Chr(LineFeed)
-                    htmEncoder = True
                 End If
 
                 If String.Compare(FirstArg, "/tab") = 0 Or String.Compare(FirstArg, "\t") = 0 Then
                     FirstArg = Chr(myTabChar)
-                    htmEncoder = True
                 End If
 
                 If String.Compare(FirstArg, "/default") = 0 Or String.Compare(FirstArg, "/def") = 0 Or String.Compare(FirstArg, "/d") = 0 Then
@@ -331,9 +322,6 @@ Module Module1
 
         Catch e As Exception
 
-            ' 255 is the documented exit code for any failure, including a cancelled or
-            ' non-numeric input box.
-            ErrChk = 255
             Console.WriteLine("Error occurred in Processing!")
             Console.WriteLine(e.Message)
             Console.WriteLine(" ")
@@ -345,7 +333,9 @@ Module Module1
             Console.WriteLine("and a NUMERIC value was NOT entered,")
             Console.WriteLine("this error could also have occurred.")
 
-            Environment.Exit(ErrChk)
+            ' 255 is the documented exit code for any failure, including a cancelled or
+            ' non-numeric input box.
+            Environment.Exit(255)
 
         End Try
 
