@@ -6,23 +6,23 @@ Module Module1
         Dim NewTitle As String
         Dim NewInputDefault As String
         Dim NewCodePage As String
-        Dim NewInputNumDE As String
-        Dim FirstArg As String
+        Dim CodePageNumberSwitch As String
+        Dim CurrentArg As String
 
-        Dim ASCIIMLEN As Object
-        Dim TMPMLEN As Object
+        Dim TITLE_MAX_LEN As Object
+        Dim MESSAGE_MAX_LEN As Object
         Dim NewButtonNum As Object
-        Dim MaxButtonsIn As Object
-        Dim ButtonNameHolder() As String
-        Dim ButtonValueHolder() As Object
+        Dim CodePageCount As Object
+        Dim CodePageNames() As String
+        Dim CodePageValues() As Object
         Dim i As Object
-        Dim LastArg As Object
+        Dim ArgCount As Object
         Dim CodePageCnt As Object
         Dim CarriageReturn As Object
         Dim LineFeed As Object
         Dim myTabChar As Object
-        Dim ArgNameIsValid As Boolean
-        Dim FlagToBeginMessageParse As Boolean
+        Dim ArgIsText As Boolean
+        Dim WordsGoToTitle As Boolean
         Dim InputTypeIsOn As Boolean
         Dim MessageBoxEnc As System.Text.Encoding
         Dim result As Object
@@ -31,74 +31,74 @@ Module Module1
         Dim NewTitleBytes() As Byte
 
         Try
-            ASCIIMLEN = 256
-            TMPMLEN = 8096
+            TITLE_MAX_LEN = 256
+            MESSAGE_MAX_LEN = 8096
             ' Title and message are built as raw bytes and only decoded after all arguments are
             ' read, so the code page can be chosen anywhere on the command line.
-            ReDim NewTitleBytes(ASCIIMLEN)
-            ReDim NewMessageBytes(TMPMLEN)
-            MaxButtonsIn = 12
-            ReDim ButtonNameHolder(MaxButtonsIn)
-            ReDim ButtonValueHolder(MaxButtonsIn)
+            ReDim NewTitleBytes(TITLE_MAX_LEN)
+            ReDim NewMessageBytes(MESSAGE_MAX_LEN)
+            CodePageCount = 12
+            ReDim CodePageNames(CodePageCount)
+            ReDim CodePageValues(CodePageCount)
             result = 0
             CodePageCnt = 0
             i = 0
             NewButtonNum = 0
-            LastArg = 0
+            ArgCount = 0
             CodePage = 0
             CarriageReturn = 13
             LineFeed = 10
             myTabChar = 9
-            FlagToBeginMessageParse = True
-            ArgNameIsValid = True
+            WordsGoToTitle = True
+            ArgIsText = True
             InputTypeIsOn = False
-            FirstArg = ""
+            CurrentArg = ""
             NewTitle = ""
             NewMessage = ""
             NewInputDefault = "1"
             NewCodePage = "0"
-            NewInputNumDE = "/1"
+            CodePageNumberSwitch = "/1"
             ' The zero fill marks both buffers as empty for CvtStr2Byte, which looks for the first
             ' zero byte.
-            Array.Clear(NewTitleBytes, 0, ASCIIMLEN)
-            Array.Clear(NewMessageBytes, 0, TMPMLEN)
+            Array.Clear(NewTitleBytes, 0, TITLE_MAX_LEN)
+            Array.Clear(NewMessageBytes, 0, MESSAGE_MAX_LEN)
 
-            ButtonNameHolder.SetValue("/English", 0)
-            ButtonNameHolder.SetValue("/Spanish", 1)
-            ButtonNameHolder.SetValue("/Portuguese", 2)
-            ButtonNameHolder.SetValue("/German", 3)
-            ButtonNameHolder.SetValue("/French", 4)
-            ButtonNameHolder.SetValue("/Italian", 5)
-            ButtonNameHolder.SetValue("/Japanese", 6)
-            ButtonNameHolder.SetValue("/Chinese", 7)
-            ButtonNameHolder.SetValue("/Korean", 8)
-            ButtonNameHolder.SetValue("/Hebrew", 9)
-            ButtonNameHolder.SetValue("/Greek", 10)
-            ButtonNameHolder.SetValue("/Arabic", 11)
+            CodePageNames.SetValue("/English", 0)
+            CodePageNames.SetValue("/Spanish", 1)
+            CodePageNames.SetValue("/Portuguese", 2)
+            CodePageNames.SetValue("/German", 3)
+            CodePageNames.SetValue("/French", 4)
+            CodePageNames.SetValue("/Italian", 5)
+            CodePageNames.SetValue("/Japanese", 6)
+            CodePageNames.SetValue("/Chinese", 7)
+            CodePageNames.SetValue("/Korean", 8)
+            CodePageNames.SetValue("/Hebrew", 9)
+            CodePageNames.SetValue("/Greek", 10)
+            CodePageNames.SetValue("/Arabic", 11)
 
-            ButtonValueHolder.SetValue(0, 0)
-            ButtonValueHolder.SetValue(0, 1)
-            ButtonValueHolder.SetValue(0, 2)
-            ButtonValueHolder.SetValue(0, 3)
-            ButtonValueHolder.SetValue(0, 4)
-            ButtonValueHolder.SetValue(0, 5)
-            ' Each value is the code page for the keyword at the same index in ButtonNameHolder; 0
+            CodePageValues.SetValue(0, 0)
+            CodePageValues.SetValue(0, 1)
+            CodePageValues.SetValue(0, 2)
+            CodePageValues.SetValue(0, 3)
+            CodePageValues.SetValue(0, 4)
+            CodePageValues.SetValue(0, 5)
+            ' Each value is the code page for the keyword at the same index in CodePageNames; 0
             ' means the system default.
-            ButtonValueHolder.SetValue(50220, 6)
-            ButtonValueHolder.SetValue(54936, 7)
-            ButtonValueHolder.SetValue(51949, 8)
-            ButtonValueHolder.SetValue(28598, 9)
-            ButtonValueHolder.SetValue(28597, 10)
-            ButtonValueHolder.SetValue(28596, 11)
+            CodePageValues.SetValue(50220, 6)
+            CodePageValues.SetValue(54936, 7)
+            CodePageValues.SetValue(51949, 8)
+            CodePageValues.SetValue(28598, 9)
+            CodePageValues.SetValue(28597, 10)
+            CodePageValues.SetValue(28596, 11)
 
             AllArguments = System.Environment.GetCommandLineArgs()
 
-            LastArg = AllArguments.GetLength(0)
+            ArgCount = AllArguments.GetLength(0)
 
             ' Index 0 of the command-line array is the program path, so this triggers with fewer
             ' than two user arguments. After the usage text, a sample title and message are loaded
             ' and the dialog is still shown.
-            If LastArg < 3 Then
+            If ArgCount < 3 Then
                 Console.WriteLine("Usage:")
                 Console.WriteLine("messagebox ...")
                 Console.WriteLine("[{ BUTTON TYPE }] ...")
@@ -180,70 +180,70 @@ Module Module1
                 Console.WriteLine("AND USE /tab INSTEAD OF \t")
                 NewTitle = "This Is My Title"
                 NewMessage = "This is my message." & Chr(13) & Chr(10) & "This is another line."
-				CvtStr2Byte(NewTitle, NewTitleBytes, ASCIIMLEN)
-				CvtStr2Byte(NewMessage, NewMessageBytes, ASCIIMLEN)
+				CvtStr2Byte(NewTitle, NewTitleBytes, TITLE_MAX_LEN)
+				CvtStr2Byte(NewMessage, NewMessageBytes, TITLE_MAX_LEN)
             End If
 
-            For i = 1 To LastArg - 1
-                ArgNameIsValid = True
-                FirstArg = AllArguments.GetValue(i)
+            For i = 1 To ArgCount - 1
+                ArgIsText = True
+                CurrentArg = AllArguments.GetValue(i)
 
-                If String.Compare(FirstArg, "/message") = 0 Or String.Compare(FirstArg, "/msg") = 0 Or String.Compare(FirstArg, "/m") = 0 Then
-                    FlagToBeginMessageParse = False
-                    ArgNameIsValid = False
+                If String.Compare(CurrentArg, "/message") = 0 Or String.Compare(CurrentArg, "/msg") = 0 Or String.Compare(CurrentArg, "/m") = 0 Then
+                    WordsGoToTitle = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/title") = 0 Or String.Compare(FirstArg, "/t") = 0 Then
-                    FlagToBeginMessageParse = True
-                    ArgNameIsValid = False
+                If String.Compare(CurrentArg, "/title") = 0 Or String.Compare(CurrentArg, "/t") = 0 Then
+                    WordsGoToTitle = True
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/ok") = 0 Or String.Compare(FirstArg, "/o") = 0 Then
+                If String.Compare(CurrentArg, "/ok") = 0 Or String.Compare(CurrentArg, "/o") = 0 Then
                     ' These numbers match the MsgBoxStyle button sets OK, OKCancel,
                     ' AbortRetryIgnore, YesNoCancel, YesNo and RetryCancel. If more than one is
                     ' given, the last wins.
                     NewButtonNum = 0
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/okcancel") = 0 Or String.Compare(FirstArg, "/oc") = 0 Then
+                If String.Compare(CurrentArg, "/okcancel") = 0 Or String.Compare(CurrentArg, "/oc") = 0 Then
                     NewButtonNum = 1
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/abortretryignore") = 0 Or String.Compare(FirstArg, "/ari") = 0 Then
+                If String.Compare(CurrentArg, "/abortretryignore") = 0 Or String.Compare(CurrentArg, "/ari") = 0 Then
                     NewButtonNum = 2
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/yesnocancel") = 0 Or String.Compare(FirstArg, "/ync") = 0 Then
+                If String.Compare(CurrentArg, "/yesnocancel") = 0 Or String.Compare(CurrentArg, "/ync") = 0 Then
                     NewButtonNum = 3
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/yesno") = 0 Or String.Compare(FirstArg, "/yn") = 0 Then
+                If String.Compare(CurrentArg, "/yesno") = 0 Or String.Compare(CurrentArg, "/yn") = 0 Then
                     NewButtonNum = 4
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/retrycancel") = 0 Or String.Compare(FirstArg, "/rc") = 0 Then
+                If String.Compare(CurrentArg, "/retrycancel") = 0 Or String.Compare(CurrentArg, "/rc") = 0 Then
                     NewButtonNum = 5
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
                 ' When set, the input box is shown instead of the message box, and any button type
                 ' is ignored.
-                If String.Compare(FirstArg, "/input") = 0 Or String.Compare(FirstArg, "/in") = 0 Or String.Compare(FirstArg, "/i") = 0 Then
+                If String.Compare(CurrentArg, "/input") = 0 Or String.Compare(CurrentArg, "/in") = 0 Or String.Compare(CurrentArg, "/i") = 0 Then
                     InputTypeIsOn = True
-                    ArgNameIsValid = False
+                    ArgIsText = False
                 End If
 
-                If String.Compare(FirstArg, "/codepage") = 0 Or String.Compare(FirstArg, "/cp") = 0 Or String.Compare(FirstArg, "/c") = 0 Or String.Compare(FirstArg, "\c") = 0 Then
-                    ArgNameIsValid = False
+                If String.Compare(CurrentArg, "/codepage") = 0 Or String.Compare(CurrentArg, "/cp") = 0 Or String.Compare(CurrentArg, "/c") = 0 Or String.Compare(CurrentArg, "\c") = 0 Then
+                    ArgIsText = False
                     ' Advancing the loop index consumes the value, so the number is not also added
                     ' to the title or message.
                     i = i + 1
-                    If i < LastArg Then
+                    If i < ArgCount Then
                         NewCodePage = AllArguments.GetValue(i)
                     End If
                     ' If /codepage is the last argument, the previous value (initially "0") is
@@ -254,49 +254,49 @@ Module Module1
 
                 ' Only indexes 0 to 11 are read; the arrays have one more slot because ReDim sets
                 ' the upper bound, not the count.
-                For CodePageCnt = 0 To MaxButtonsIn - 1
-                    If String.Compare(FirstArg, ButtonNameHolder(CodePageCnt)) = 0 Then
-                        ArgNameIsValid = False
-                        CodePage = ButtonValueHolder(CodePageCnt)
+                For CodePageCnt = 0 To CodePageCount - 1
+                    If String.Compare(CurrentArg, CodePageNames(CodePageCnt)) = 0 Then
+                        ArgIsText = False
+                        CodePage = CodePageValues(CodePageCnt)
                     End If
                 Next
 
                 ' The numeric forms /1 to /12 pick the same table entry as the keywords,
                 ' one-based. Example: /7 takes index 6, code page 50220.
-                For CodePageCnt = 1 To MaxButtonsIn
-                    NewInputNumDE = "/" & CStr(CodePageCnt)
-                    If String.Compare(FirstArg, NewInputNumDE) = 0 Then
-                        ArgNameIsValid = False
-                        CodePage = ButtonValueHolder(CodePageCnt - 1)
+                For CodePageCnt = 1 To CodePageCount
+                    CodePageNumberSwitch = "/" & CStr(CodePageCnt)
+                    If String.Compare(CurrentArg, CodePageNumberSwitch) = 0 Then
+                        ArgIsText = False
+                        CodePage = CodePageValues(CodePageCnt - 1)
                     End If
                 Next
 
                 ' The word is replaced with CR LF but stays valid, so it is appended to the
                 ' current title or message like any other word.
-                If String.Compare(FirstArg, "/crlf") = 0 Or String.Compare(FirstArg, "\n") = 0 Or String.Compare(FirstArg, "\r") = 0 Or String.Compare(FirstArg, "/n") = 0 Or String.Compare(FirstArg, "/r") = 0 Or String.Compare(FirstArg, "_") = 0 Then
-                    FirstArg = Chr(CarriageReturn) & Chr(LineFeed)
+                If String.Compare(CurrentArg, "/crlf") = 0 Or String.Compare(CurrentArg, "\n") = 0 Or String.Compare(CurrentArg, "\r") = 0 Or String.Compare(CurrentArg, "/n") = 0 Or String.Compare(CurrentArg, "/r") = 0 Or String.Compare(CurrentArg, "_") = 0 Then
+                    CurrentArg = Chr(CarriageReturn) & Chr(LineFeed)
                 End If
 
-                If String.Compare(FirstArg, "/tab") = 0 Or String.Compare(FirstArg, "\t") = 0 Then
-                    FirstArg = Chr(myTabChar)
+                If String.Compare(CurrentArg, "/tab") = 0 Or String.Compare(CurrentArg, "\t") = 0 Then
+                    CurrentArg = Chr(myTabChar)
                 End If
 
-                If String.Compare(FirstArg, "/default") = 0 Or String.Compare(FirstArg, "/def") = 0 Or String.Compare(FirstArg, "/d") = 0 Then
-                    ArgNameIsValid = False
+                If String.Compare(CurrentArg, "/default") = 0 Or String.Compare(CurrentArg, "/def") = 0 Or String.Compare(CurrentArg, "/d") = 0 Then
+                    ArgIsText = False
                     ' The value is consumed here and used only as the InputBox default.
                     i = i + 1
-                    If i < LastArg Then
+                    If i < ArgCount Then
                         NewInputDefault = AllArguments.GetValue(i)
                     End If
                 End If
 
                 ' Any word not recognised as a switch is text. Words before the first /message go
                 ' to the title, because the flag starts as True.
-                If ArgNameIsValid = True Then
-                    If FlagToBeginMessageParse = True Then
-                        CvtStr2Byte(FirstArg, NewTitleBytes, ASCIIMLEN)
+                If ArgIsText = True Then
+                    If WordsGoToTitle = True Then
+                        CvtStr2Byte(CurrentArg, NewTitleBytes, TITLE_MAX_LEN)
                     Else
-                        CvtStr2Byte(FirstArg, NewMessageBytes, TMPMLEN)
+                        CvtStr2Byte(CurrentArg, NewMessageBytes, MESSAGE_MAX_LEN)
                     End If
                 End If
             Next
@@ -349,17 +349,17 @@ Module Module1
 
         Dim k, string_before_me, string_max_len, myCharIndex As Object
         Dim string_item As Char
-        Dim CarriageReturn, LineFeed, myTabChar, ARABIC_SPACE_CODE, myByteIndex, NewCharVal As Byte
+        Dim CarriageReturn, LineFeed, myTabChar, SPACE_CODE, myByteValue, NewCharVal As Byte
 
         string_before_me = 0
         myCharIndex = 0
         string_item = Chr(0)
-        myByteIndex = 0
+        myByteValue = 0
         NewCharVal = 0
         CarriageReturn = 13
         LineFeed = 10
         myTabChar = 9
-        ARABIC_SPACE_CODE = 32
+        SPACE_CODE = 32
 
         ' Text already in the buffer ends at the first zero byte, so each call appends after
         ' earlier words; this relies on the buffer being zero-filled beforehand.
@@ -387,8 +387,8 @@ Module Module1
             ' Each character holds a byte of the word in the current ANSI code page. The bytes are
             ' later decoded under the chosen code page, which is how text typed under one code page
             ' is shown in another language.
-            myByteIndex = AscW(string_item)
-            byteArrayHolder.SetValue(myByteIndex, myCharIndex)
+            myByteValue = AscW(string_item)
+            byteArrayHolder.SetValue(myByteValue, myCharIndex)
 
             k = k + 1
         Next
@@ -396,7 +396,7 @@ Module Module1
         ' word from the next, except after a line break or tab, so those do not gain a leading
         ' space.
         If (myCharIndex > 0 AndAlso byteArrayHolder.GetValue(myCharIndex - 1) <> CarriageReturn) AndAlso (byteArrayHolder.GetValue(myCharIndex - 1) <> LineFeed) AndAlso (byteArrayHolder.GetValue(myCharIndex - 1) <> myTabChar) Then
-            byteArrayHolder.SetValue(ARABIC_SPACE_CODE, myCharIndex)
+            byteArrayHolder.SetValue(SPACE_CODE, myCharIndex)
         End If
 
 	End Sub
