@@ -185,7 +185,7 @@ EH:
         ' Every Internet Explorer process tree is killed whether or not a window was opened.
         Process.Start(strApplicationFolder & "\" & "taskkill.exe", "/f /im iexplore.exe /t")
     End Sub
-    Public Sub ButtonAccess_Click(sender As System.Object, e As System.EventArgs) Handles CheckBoxAccess.Click
+    Public Sub CheckBoxAccess_Click(sender As System.Object, e As System.EventArgs) Handles CheckBoxAccess.Click
         ConvertAddress(Me)
     End Sub
     Public Sub ConvertAddress(ByRef Form As Form1)

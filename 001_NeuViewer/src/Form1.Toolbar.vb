@@ -423,13 +423,13 @@ cleanup:
     End Sub
 
     ''' <summary>
-    ''' Waits nMilliseconds and schedules FirewallOpReadFile through DelayComplete after the same
-    ''' interval. bCompleted is never set to True here.
+    ''' Waits nMilliseconds and schedules FirewallOpReadFile through DelayFirewallComplete after
+    ''' the same interval. bCompleted is never set to True here.
     ''' </summary>
     Public Function DelayFirewall(ByVal nMilliseconds As Integer, ByRef bCompleted As Boolean) As Boolean
         bCompleted = False
         Dim autoEvent As AutoResetEvent = New AutoResetEvent(False)
-        Dim tcb As TimerCallback = AddressOf DelayComplete
+        Dim tcb As TimerCallback = AddressOf DelayFirewallComplete
         Dim tmr As Timer = New Timer(tcb, autoEvent, nMilliseconds, nMilliseconds)
         autoEvent.WaitOne(nMilliseconds, False)
 
@@ -437,12 +437,12 @@ cleanup:
         Return bCompleted
     End Function
     ''' <summary>
-    ''' Same as DelayFirewall, through DelayFirewallComplete, which also calls FirewallOpReadFile.
+    ''' Same as DelayFirewall, through DelayComplete, which also calls FirewallOpReadFile.
     ''' </summary>
     Public Function Delay(ByVal nMilliseconds As Integer, ByRef bCompleted As Boolean) As Boolean
         bCompleted = False
         Dim autoEvent As AutoResetEvent = New AutoResetEvent(False)
-        Dim tcb As TimerCallback = AddressOf DelayFirewallComplete
+        Dim tcb As TimerCallback = AddressOf DelayComplete
         Dim tmr As Timer = New Timer(tcb, autoEvent, nMilliseconds, nMilliseconds)
         autoEvent.WaitOne(nMilliseconds, False)
 
@@ -454,7 +454,7 @@ cleanup:
     ''' Sleeps once for the full nMilliseconds and exits on the next check; zero or a negative value
     ''' returns at once. Always returns True.
     ''' </summary>
-    Public Function Delay_2(ByVal nMilliseconds As Integer, ByRef bCompleted As Boolean) As Boolean
+    Public Function DelaySleep(ByVal nMilliseconds As Integer, ByRef bCompleted As Boolean) As Boolean
         bCompleted = False
         Dim sTimer As Date = Date.Now
         Dim eTimer As Date = Date.Now() + TimeSpan.FromMilliseconds(nMilliseconds)
