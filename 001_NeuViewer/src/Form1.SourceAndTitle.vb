@@ -8,7 +8,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub SwitchSourceButton(ByRef Form As Form1, ByVal bSwitch As Boolean, ByVal bSave As Boolean)
         Dim strSource As String = Nothing
-        Dim strSource_b As String = Nothing
+        Dim strSourceEdited As String = Nothing
         On Error GoTo EndProc
         If bSwitch = True Then
             ' Flips the flag: True becomes False and False becomes True.
@@ -85,13 +85,13 @@ Partial Public Class Form1
                 ' differs from strSourceCode and bSourceCodeChanged is set.
                 If bSwitch And bSave Then
                     If CheckBoxShowErrors.Checked = True Then
-                        strSource_b = Form.RichTextBoxSource.Text.Trim()
-                        If (Form.ComboBoxAddress.Text.Trim <> "about:blank" Or strSource_b.Length > 14) And Form.isHide = False Then
-                            If Not strSourceCode = Nothing And strSourceCode <> "" And Not strSourceCode.Equals(strSource_b) And bSourceCodeChanged Then
+                        strSourceEdited = Form.RichTextBoxSource.Text.Trim()
+                        If (Form.ComboBoxAddress.Text.Trim <> "about:blank" Or strSourceEdited.Length > 14) And Form.isHide = False Then
+                            If Not strSourceCode = Nothing And strSourceCode <> "" And Not strSourceCode.Equals(strSourceEdited) And bSourceCodeChanged Then
                                 If Not Form.WebBrowser1.DocumentText Is Nothing Then
                                     ' Setting DocumentText loads the edited markup into the
                                     ' browser as a new document.
-                                    Form.WebBrowser1.DocumentText = strSource_b
+                                    Form.WebBrowser1.DocumentText = strSourceEdited
                                 End If
                                 ' Puts strURL back in the address box after the edited source has
                                 ' been loaded.
@@ -208,11 +208,11 @@ Partial Public Class Form1
             ' before the pane text is replaced from the browser.
             If bSwitch And bSave Then
                 If CheckBoxShowErrors.Checked = True Then
-                    strSource_b = Form.RichTextBoxSource.Text.Trim()
-                    If (Form.ComboBoxAddress.Text.Trim <> "about:blank" Or strSource_b.Length > 14) And Form.isHide = False Then
-                        If Not strSourceCode = Nothing And strSourceCode <> "" And Not strSourceCode.Equals(strSource_b) And bSourceCodeChanged Then
+                    strSourceEdited = Form.RichTextBoxSource.Text.Trim()
+                    If (Form.ComboBoxAddress.Text.Trim <> "about:blank" Or strSourceEdited.Length > 14) And Form.isHide = False Then
+                        If Not strSourceCode = Nothing And strSourceCode <> "" And Not strSourceCode.Equals(strSourceEdited) And bSourceCodeChanged Then
                             If Not Form.WebBrowser1.DocumentText Is Nothing Then
-                                Form.WebBrowser1.DocumentText = strSource_b
+                                Form.WebBrowser1.DocumentText = strSourceEdited
                             End If
                         End If
                     End If
@@ -293,12 +293,12 @@ EndProc:
     ''' file name. Static locals keep their values between calls on this form.
     ''' </summary>
     Public Sub UpdateTitle(ByRef Form As Form1)
-        Static strLastDocumentTitle As String
+        Static strLastProductName As String
         Static strTitle As String
         Static intStarter As Integer
-        Static strTitlePage As String
-        Dim sProductNameWithVersionN As String
-        Dim strprogressbar As String
+        Static strLastPageTitle As String
+        Dim strProductText As String
+        Dim strProductName As String
         ' Counts calls, capped at 96. Calls 1 to 23 use the long product text, 24 to 47 use name
         ' and version, 48 to 71 use the short name, and 72 onward use no prefix.
         If intStarter < 96 Then
@@ -306,18 +306,18 @@ EndProc:
         End If
         ' When the product name contains this marker, the prefix is always empty.
         If Form.ProductName.IndexOf("777___777") > -1 Then
-            sProductNameWithVersionN = ""
+            strProductText = ""
         Else
             If intStarter < 24 Then
-                sProductNameWithVersionN = "NeuViewer by TelriRix.com"
+                strProductText = "NeuViewer by TelriRix.com"
             Else
                 If intStarter < 48 Then
-                    sProductNameWithVersionN = Form.ProductName & " Version: " & Form.ProductVersion
+                    strProductText = Form.ProductName & " Version: " & Form.ProductVersion
                 Else
                     If intStarter < 72 Then
-                        sProductNameWithVersionN = "NeuViewer"
+                        strProductText = "NeuViewer"
                     Else
-                        sProductNameWithVersionN = ""
+                        strProductText = ""
                     End If
                 End If
             End If
@@ -332,21 +332,21 @@ EndProc:
             strTitle = Form.Text.Trim
         End If
 
-        Dim strTitleProduct_b As String = sProductNameWithVersionN
+        Dim strCaptionPrefix As String = strProductText
         Dim strNewTitle As String
-        Dim strTitle_b As String = ""
+        Dim strPageTitle As String = ""
 
-        Dim lngIndex1 As Integer = -1
+        Dim nIndex As Integer = -1
         ' Reading Document.Title throws when no document is loaded, so a failure counts as no
         ' title.
         Try
-            strTitle_b = Form.WebBrowser1.Document.Title
+            strPageTitle = Form.WebBrowser1.Document.Title
         Catch ex As Exception
-            strTitle_b = ""
+            strPageTitle = ""
         End Try
 
         Try
-            If strTitle_b.Trim.Length = 0 And ComboBoxAddress.Text.Trim.Length > 0 And ComboBoxAddress.Text.Trim <> "about:blank" Then
+            If strPageTitle.Trim.Length = 0 And ComboBoxAddress.Text.Trim.Length > 0 And ComboBoxAddress.Text.Trim <> "about:blank" Then
                 If ComboBoxAddress.Text.Trim.Substring(ComboBoxAddress.Text.Trim.Length - 1) = "/" Or ComboBoxAddress.Text.Trim.Substring(ComboBoxAddress.Text.Trim.Length - 1) = "\" Then
                     strFileDirectory = ComboBoxAddress.Text.Trim.Substring(0, ComboBoxAddress.Text.Trim.Length - 1)
                 Else
@@ -354,12 +354,12 @@ EndProc:
                 End If
                 ' A backslash is searched first. A forward slash is used only when the text has no
                 ' backslash.
-                lngIndex1 = strFileDirectory.LastIndexOf("\"c)
-                If lngIndex1 < 0 Then
-                    lngIndex1 = strFileDirectory.LastIndexOf("/")
+                nIndex = strFileDirectory.LastIndexOf("\"c)
+                If nIndex < 0 Then
+                    nIndex = strFileDirectory.LastIndexOf("/")
                 End If
-                If lngIndex1 > -1 Then
-                    strFileName = strFileDirectory.Substring(lngIndex1 + 1, strFileDirectory.Length - (lngIndex1 + 1)).Trim()
+                If nIndex > -1 Then
+                    strFileName = strFileDirectory.Substring(nIndex + 1, strFileDirectory.Length - (nIndex + 1)).Trim()
                     strFileDirectory = strFileName
                 End If
                 If strFileDirectory.IndexOf("%20") > -1 Then
@@ -374,47 +374,47 @@ EndProc:
         End Try
 
         If strFileDirectory.Trim.Length > 0 Then
-            strTitle_b = strFileDirectory
+            strPageTitle = strFileDirectory
         End If
-        lngIndex1 = -1
-        lngIndex1 = strTitle_b.IndexOf("@")
+        nIndex = -1
+        nIndex = strPageTitle.IndexOf("@")
 
         ' Unless ExistsFlaunt is set, only the text after the first "@" is kept. For example,
         ' "user@page" becomes "page".
-        If lngIndex1 > -1 And Form.ExistsFlaunt = False Then
-            strTitle_b = strTitle_b.Substring(lngIndex1 + 1)
+        If nIndex > -1 And Form.ExistsFlaunt = False Then
+            strPageTitle = strPageTitle.Substring(nIndex + 1)
         End If
-        If strTitlePage Is Nothing Then
-            strTitlePage = strTitle_b
+        If strLastPageTitle Is Nothing Then
+            strLastPageTitle = strPageTitle
         End If
 
 
-        lngIndex1 = -1
+        nIndex = -1
         ' Only the prefix text before the first " - " is kept. The separator is added again below
         ' only when there is a page title.
-        lngIndex1 = strTitleProduct_b.IndexOf(strSeparator)
-        If lngIndex1 > -1 Then
-            strprogressbar = strTitleProduct_b.Substring(0, lngIndex1).Trim
+        nIndex = strCaptionPrefix.IndexOf(strSeparator)
+        If nIndex > -1 Then
+            strProductName = strCaptionPrefix.Substring(0, nIndex).Trim
         Else
-            strprogressbar = strTitleProduct_b
+            strProductName = strCaptionPrefix
         End If
-        If strTitle_b.Trim.Length > 0 Then
-            If strprogressbar.Trim.Length > 0 Then
-                strTitleProduct_b = strprogressbar & strSeparator
+        If strPageTitle.Trim.Length > 0 Then
+            If strProductName.Trim.Length > 0 Then
+                strCaptionPrefix = strProductName & strSeparator
             Else
-                strTitleProduct_b = ""
+                strCaptionPrefix = ""
             End If
         End If
 
-        If strLastDocumentTitle Is Nothing Then
-            strLastDocumentTitle = strprogressbar
+        If strLastProductName Is Nothing Then
+            strLastProductName = strProductName
         End If
         ' The caption is left alone when the title and prefix match the last call and the caption
         ' already contains the title. This avoids resetting Form.Text on every status update.
-        If strTitle_b.Trim() = strTitlePage.Trim() Then
-            If strprogressbar.Trim = strLastDocumentTitle.Trim Then
-                If Form.Text.Trim.IndexOf(strTitle_b) > -1 Then
-                    strTitlePage = strTitle_b
+        If strPageTitle.Trim() = strLastPageTitle.Trim() Then
+            If strProductName.Trim = strLastProductName.Trim Then
+                If Form.Text.Trim.IndexOf(strPageTitle) > -1 Then
+                    strLastPageTitle = strPageTitle
                     Return
                 End If
             End If
@@ -423,15 +423,15 @@ EndProc:
 
         ' The last title and prefix are remembered before the caption is compared, so the next
         ' call sees this state even if no change is made.
-        strTitlePage = strTitle_b
-        strLastDocumentTitle = strprogressbar
+        strLastPageTitle = strPageTitle
+        strLastProductName = strProductName
         Try
-            If strTitle_b.Trim.Length > 0 Then
+            If strPageTitle.Trim.Length > 0 Then
 
-                If strTitleProduct_b.Trim.Length > 0 Then
-                    strNewTitle = strTitleProduct_b & strTitle_b
+                If strCaptionPrefix.Trim.Length > 0 Then
+                    strNewTitle = strCaptionPrefix & strPageTitle
                 Else
-                    strNewTitle = strTitle_b
+                    strNewTitle = strPageTitle
                 End If
                 ' Form.Text is assigned only when the new caption differs after trimming.
                 If strNewTitle.Trim = strTitle.Trim Then
@@ -440,7 +440,7 @@ EndProc:
                     Form.Text = strNewTitle
                 End If
             Else
-                strNewTitle = strTitleProduct_b
+                strNewTitle = strCaptionPrefix
                 If strNewTitle.Trim = strTitle.Trim Then
                     Return
                 Else
@@ -455,7 +455,7 @@ EndProc:
 
         Catch ex As Exception
             ' If building the caption fails, the bare product prefix is used.
-            strNewTitle = sProductNameWithVersionN
+            strNewTitle = strProductText
             If strNewTitle.Trim = strTitle.Trim Then
                 Return
             Else
@@ -472,9 +472,9 @@ EndProc:
     ''' </summary>
     Public Sub GoogleSearch(ByRef Form As Form1, ByVal Loc As Integer)
         If Form.ComboBoxAddress.Text.IndexOf("http://www.google.com") > -1 Then Exit Sub
-        Dim frmDialog_b As New Form2()
-        Dim path_a As String = strApplicationDataFolder & "\GoogleSearchOk.txt"
-        Dim path_b As String = strApplicationDataFolder & "\GoogleSearchOkCopy.txt"
+        Dim frmSearchChoice As New Form2()
+        Dim strChoiceFile As String = strApplicationDataFolder & "\GoogleSearchOk.txt"
+        Dim strChoiceFileCopy As String = strApplicationDataFolder & "\GoogleSearchOkCopy.txt"
         ' Each phrase is matched with a straight apostrophe, with Chr(145) and Chr(146), and with
         ' the &rsquo; entity, so differently encoded error pages all match.
         If (Form.Text.Trim.IndexOf("Internet Explorer cannot") > -1 Or Form.Text.Trim.IndexOf("Internet Explorer can't") > -1 Or Form.Text.Trim.IndexOf("Internet Explorer can&rsquo;t") > -1 Or Form.Text.Trim.IndexOf("This Program cannot") > -1 Or Form.Text.Trim.IndexOf("This Program can't") > -1 Or Form.Text.Trim.IndexOf("This Program can" & Chr(145) & "t") > -1 Or Form.Text.Trim.IndexOf("This Program can" & Chr(146) & "t") > -1 Or Form.Text.Trim.IndexOf("This Program can&rsquo;t") > -1 Or Form.Text.Trim.IndexOf("This program cannot") > -1 Or Form.Text.Trim.IndexOf("This program can't") > -1 Or Form.Text.Trim.IndexOf("This program can" & Chr(145) & "t") > -1 Or Form.Text.Trim.IndexOf("This program can" & Chr(146) & "t") > -1 Or Form.Text.Trim.IndexOf("This program can&rsquo;t") > -1 Or Form.Text.Trim.IndexOf("This Page cannot") > -1 Or Form.Text.Trim.IndexOf("This Page can't") > -1 Or Form.Text.Trim.IndexOf("This Page can" & Chr(145) & "t") > -1 Or Form.Text.Trim.IndexOf("This Page can" & Chr(146) & "t") > -1 Or Form.Text.Trim.IndexOf("This Page can&rsquo;t") > -1 Or Form.Text.Trim.IndexOf("This page cannot") > -1 Or Form.Text.Trim.IndexOf("This page can't") > -1 Or Form.Text.Trim.IndexOf("This page can" & Chr(145) & "t") > -1 Or Form.Text.Trim.IndexOf("This page can" & Chr(146) & "t") > -1 Or Form.Text.Trim.IndexOf("This page can&rsquo;t") > -1) Or _
@@ -491,22 +491,22 @@ EndProc:
                 WebBrowser1.Document.Body.InnerText = "Your web page cannot be displayed." & vbCrLf & vbCrLf & "You may desire to confirm that you have entered a working URL address" & vbCrLf & "and that you have an internet connection."
                 ' Form2 is modal. The choice it makes is read afterwards from GoogleSearchOk.txt
                 ' in the application data folder.
-                frmDialog_b.ShowDialog()
-                frmDialog_b.Dispose()
+                frmSearchChoice.ShowDialog()
+                frmSearchChoice.Dispose()
 
-                If FileIO.FileSystem.FileExists(path_a) Then
+                If FileIO.FileSystem.FileExists(strChoiceFile) Then
                     Dim strLastContent As String = "Search Text"
                     ' The file is copied and the copy is read. Each On Error target skips just the
                     ' failed step. If reading fails, strLastContent stays "Search Text", which
                     ' contains "Text" and so gives a plain search.
                     On Error GoTo A0
-                    If FileIO.FileSystem.FileExists(path_b) Then
-                        FileIO.FileSystem.DeleteFile(path_b)
+                    If FileIO.FileSystem.FileExists(strChoiceFileCopy) Then
+                        FileIO.FileSystem.DeleteFile(strChoiceFileCopy)
                     End If
-                    FileIO.FileSystem.CopyFile(path_a, path_b)
+                    FileIO.FileSystem.CopyFile(strChoiceFile, strChoiceFileCopy)
 A0:
                     On Error GoTo A1
-                    strLastContent = FileIO.FileSystem.ReadAllText(path_b)
+                    strLastContent = FileIO.FileSystem.ReadAllText(strChoiceFileCopy)
 A1:
                     ' The order matters: "Images" wins over "Videos", which wins over "Text". Any
                     ' other content also gives a plain search.
@@ -526,8 +526,8 @@ A1:
                     End If
                     On Error GoTo A2
                     ' The copy is removed after use, and a failed delete is ignored.
-                    If FileIO.FileSystem.FileExists(path_b) Then
-                        FileIO.FileSystem.DeleteFile(path_b)
+                    If FileIO.FileSystem.FileExists(strChoiceFileCopy) Then
+                        FileIO.FileSystem.DeleteFile(strChoiceFileCopy)
                     End If
 A2:
                 End If
