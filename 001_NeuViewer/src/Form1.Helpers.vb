@@ -15,7 +15,7 @@ Partial Public Class Form1
 
     Public Sub ImportURLAddrProc(ByRef Form As Form1, strArrayAddr As ArrayList)
         bKillSearch = False
-        Dim isPerformDeepSearchDialogResult As Object = DialogResult.Yes
+        Dim drShallowSearch As Object = DialogResult.Yes
         Dim ofd As New OpenFileDialog
         Dim dr As DialogResult
         Dim strImportFile As String = strApplicationDataFolder & "\neuviewer_log.txt"
@@ -35,14 +35,14 @@ Partial Public Class Form1
             strImportFile = ofd.FileName
             strImportFilter = InputBox("Enter Import Filter - Leave Blank For No Filtering", "Import Filter")
             If strImportFilter.Length > 0 Then
-                isPerformDeepSearchDialogResult = MessageBox.Show("Is a Shallow Search Good Enough ?  Otherwise, Click No for Deep Search", "Search Depth", MessageBoxButtons.YesNo)
+                drShallowSearch = MessageBox.Show("Is a Shallow Search Good Enough ?  Otherwise, Click No for Deep Search", "Search Depth", MessageBoxButtons.YesNo)
             End If
             ' The import runs when the dialog was closed with Open on a file that exists.
             If dr = DialogResult.OK AndAlso FileIO.FileSystem.FileExists(strImportFile) Then
                 ' The worker thread reads these fields, so they are set before it starts.
                 worker_strImportFile = strImportFile
                 worker_strImportFilter = strImportFilter
-                worker_bSkip = isPerformDeepSearchDialogResult
+                worker_bSkip = drShallowSearch
                 ' Only one import thread runs at a time; a live one is left alone.
                 If th_ImportFile.IsAlive = False Then
                     th_ImportFile = New System.Threading.Thread(AddressOf worker_ImportFile)

@@ -4,15 +4,15 @@ Partial Public Class Form1
     Public Sub StartNewWindow(ByRef Form As Form1, ByVal nBrowser As Integer, ByVal bStartWindowWithFallBack As Boolean, ByVal bNewWindow As Boolean)
         Dim strParams As String = ""
         Dim strProgram As String
-        Dim strReturn As String
+        Dim strAddress As String
         Dim x As Integer = 0
         Dim k As Integer = Form.CmdLine.Length
         Dim strCmdLine As String = ""
         Dim strCmdLineLower As String
-        Dim strPreviousReturn As String = ""
+        Dim strPreviousCmdLine As String = ""
 
         For x = 0 To k - 1
-            strPreviousReturn = strCmdLine
+            strPreviousCmdLine = strCmdLine
             strCmdLine = Form.CmdLine.GetValue(x).ToString()
             strCmdLineLower = strCmdLine.ToLower
             If strCmdLine.Length > 6 Then
@@ -21,29 +21,29 @@ Partial Public Class Form1
                 End If
             End If
             If ((strCmdLine.IndexOf("/") < 0) And _
-                (String.Compare(strPreviousReturn, "/access") = 0 Or String.Compare(strPreviousReturn, "/Access") = 0 Or String.Compare(strPreviousReturn, "/ACCESS") = 0 Or String.Compare(strPreviousReturn, "/acc") = 0 Or String.Compare(strPreviousReturn, "/Acc") = 0 Or String.Compare(strPreviousReturn, "/ACC") = 0 Or _
-                 String.Compare(strPreviousReturn, "/security") = 0 Or String.Compare(strPreviousReturn, "/Security") = 0 Or String.Compare(strPreviousReturn, "/SECURITY") = 0 Or String.Compare(strPreviousReturn, "/secure") = 0 Or String.Compare(strPreviousReturn, "/Secure") = 0 Or String.Compare(strPreviousReturn, "/SECURE") = 0 Or _
-                 String.Compare(strPreviousReturn, "/sec") = 0 Or String.Compare(strPreviousReturn, "/Sec") = 0 Or String.Compare(strPreviousReturn, "/SEC") = 0 Or _
-                 String.Compare(strPreviousReturn, "/password") = 0 Or String.Compare(strPreviousReturn, "/Password") = 0 Or String.Compare(strPreviousReturn, "/PASSWORD") = 0 Or String.Compare(strPreviousReturn, "/PassWord") = 0 Or _
-                 String.Compare(strPreviousReturn, "/passWord") = 0 Or String.Compare(strPreviousReturn, "/PASSWord") = 0 Or String.Compare(strPreviousReturn, "/PASSword") = 0 Or String.Compare(strPreviousReturn, "/PassWORD") = 0 Or _
-                 String.Compare(strPreviousReturn, "/pass") = 0 Or String.Compare(strPreviousReturn, "/Pass") = 0 Or String.Compare(strPreviousReturn, "/PASS") = 0 Or String.Compare(strPreviousReturn, "/P") = 0 Or String.Compare(strPreviousReturn, "/p") = 0 Or _
-                 String.Compare(strPreviousReturn, "/username") = 0 Or String.Compare(strPreviousReturn, "/Username") = 0 Or String.Compare(strPreviousReturn, "/USERNAME") = 0 Or _
-                 String.Compare(strPreviousReturn, "/userid") = 0 Or String.Compare(strPreviousReturn, "/Userid") = 0 Or String.Compare(strPreviousReturn, "/USERID") = 0 Or String.Compare(strPreviousReturn, "/userid") = 0 Or _
-                 String.Compare(strPreviousReturn, "/UserId") = 0 Or String.Compare(strPreviousReturn, "/UserID") = 0 Or String.Compare(strPreviousReturn, "/UserID") = 0 Or String.Compare(strPreviousReturn, "/userID") = 0 Or _
-                 String.Compare(strPreviousReturn, "/USERid") = 0 Or String.Compare(strPreviousReturn, "/USERId") = 0 Or String.Compare(strPreviousReturn, "/user") = 0 Or String.Compare(strPreviousReturn, "/User") = 0 Or String.Compare(strPreviousReturn, "/USER") = 0 Or _
-                 String.Compare(strPreviousReturn, "/id") = 0 Or String.Compare(strPreviousReturn, "/Id") = 0 Or String.Compare(strPreviousReturn, "/ID") = 0 Or String.Compare(strPreviousReturn, "/I") = 0 Or String.Compare(strPreviousReturn, "/i") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_coarse") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Coarse") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_COARSE") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_crse") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Crse") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_CRSE") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_c") = 0 Or String.Compare(strPreviousReturn, "/Zoom_C") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_C") = 0 Or String.Compare(strPreviousReturn, "/zoomc") = 0 Or String.Compare(strPreviousReturn, "/ZoomC") = 0 Or String.Compare(strPreviousReturn, "/ZOOMC") = 0 Or _
-                 String.Compare(strPreviousReturn, "/flaunt") = 0 Or String.Compare(strPreviousReturn, "/Flaunt") = 0 Or String.Compare(strPreviousReturn, "/FLAUNT") = 0 Or String.Compare(strPreviousReturn, "/ft") = 0 Or String.Compare(strPreviousReturn, "/Ft") = 0 Or String.Compare(strPreviousReturn, "/FT") = 0 Or _
-                 String.Compare(strPreviousReturn, "/fl") = 0 Or String.Compare(strPreviousReturn, "/Fl") = 0 Or String.Compare(strPreviousReturn, "/FL") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_w") = 0 Or String.Compare(strPreviousReturn, "/zoom_W") = 0 Or String.Compare(strPreviousReturn, "/Zoom_W") = 0 Or String.Compare(strPreviousReturn, "/Zoom_w") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_W") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_width") = 0 Or String.Compare(strPreviousReturn, "/zoom_Width") = 0 Or String.Compare(strPreviousReturn, "/Zoom_width") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Width") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_WIDTH") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_horizontal") = 0 Or String.Compare(strPreviousReturn, "/Zoom_horizontal") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Horizontal") = 0 Or String.Compare(strPreviousReturn, "/zoom_Horizontal") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_HORIZONTAL") = 0 Or _
-                 String.Compare(strPreviousReturn, "/zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_horiz") = 0 Or String.Compare(strPreviousReturn, "/Zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/zoom_Horiz") = 0 Or String.Compare(strPreviousReturn, "/ZOOM_HORIZ") = 0 Or _
-                 String.Compare(strPreviousReturn, "/disable") = 0 Or String.Compare(strPreviousReturn, "/Disable") = 0 Or String.Compare(strPreviousReturn, "/DISABLE") = 0 Or _
-                 String.Compare(strPreviousReturn, "/disables") = 0 Or String.Compare(strPreviousReturn, "/Disables") = 0 Or String.Compare(strPreviousReturn, "/DISABLES") = 0 Or _
-                 String.Compare(strPreviousReturn, "/D") = 0 Or String.Compare(strPreviousReturn, "/d") = 0)) Then
+                (String.Compare(strPreviousCmdLine, "/access") = 0 Or String.Compare(strPreviousCmdLine, "/Access") = 0 Or String.Compare(strPreviousCmdLine, "/ACCESS") = 0 Or String.Compare(strPreviousCmdLine, "/acc") = 0 Or String.Compare(strPreviousCmdLine, "/Acc") = 0 Or String.Compare(strPreviousCmdLine, "/ACC") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/security") = 0 Or String.Compare(strPreviousCmdLine, "/Security") = 0 Or String.Compare(strPreviousCmdLine, "/SECURITY") = 0 Or String.Compare(strPreviousCmdLine, "/secure") = 0 Or String.Compare(strPreviousCmdLine, "/Secure") = 0 Or String.Compare(strPreviousCmdLine, "/SECURE") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/sec") = 0 Or String.Compare(strPreviousCmdLine, "/Sec") = 0 Or String.Compare(strPreviousCmdLine, "/SEC") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/password") = 0 Or String.Compare(strPreviousCmdLine, "/Password") = 0 Or String.Compare(strPreviousCmdLine, "/PASSWORD") = 0 Or String.Compare(strPreviousCmdLine, "/PassWord") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/passWord") = 0 Or String.Compare(strPreviousCmdLine, "/PASSWord") = 0 Or String.Compare(strPreviousCmdLine, "/PASSword") = 0 Or String.Compare(strPreviousCmdLine, "/PassWORD") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/pass") = 0 Or String.Compare(strPreviousCmdLine, "/Pass") = 0 Or String.Compare(strPreviousCmdLine, "/PASS") = 0 Or String.Compare(strPreviousCmdLine, "/P") = 0 Or String.Compare(strPreviousCmdLine, "/p") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/username") = 0 Or String.Compare(strPreviousCmdLine, "/Username") = 0 Or String.Compare(strPreviousCmdLine, "/USERNAME") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/userid") = 0 Or String.Compare(strPreviousCmdLine, "/Userid") = 0 Or String.Compare(strPreviousCmdLine, "/USERID") = 0 Or String.Compare(strPreviousCmdLine, "/userid") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/UserId") = 0 Or String.Compare(strPreviousCmdLine, "/UserID") = 0 Or String.Compare(strPreviousCmdLine, "/UserID") = 0 Or String.Compare(strPreviousCmdLine, "/userID") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/USERid") = 0 Or String.Compare(strPreviousCmdLine, "/USERId") = 0 Or String.Compare(strPreviousCmdLine, "/user") = 0 Or String.Compare(strPreviousCmdLine, "/User") = 0 Or String.Compare(strPreviousCmdLine, "/USER") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/id") = 0 Or String.Compare(strPreviousCmdLine, "/Id") = 0 Or String.Compare(strPreviousCmdLine, "/ID") = 0 Or String.Compare(strPreviousCmdLine, "/I") = 0 Or String.Compare(strPreviousCmdLine, "/i") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_coarse") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_Coarse") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_COARSE") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_crse") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_Crse") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_CRSE") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_c") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_C") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_C") = 0 Or String.Compare(strPreviousCmdLine, "/zoomc") = 0 Or String.Compare(strPreviousCmdLine, "/ZoomC") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOMC") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/flaunt") = 0 Or String.Compare(strPreviousCmdLine, "/Flaunt") = 0 Or String.Compare(strPreviousCmdLine, "/FLAUNT") = 0 Or String.Compare(strPreviousCmdLine, "/ft") = 0 Or String.Compare(strPreviousCmdLine, "/Ft") = 0 Or String.Compare(strPreviousCmdLine, "/FT") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/fl") = 0 Or String.Compare(strPreviousCmdLine, "/Fl") = 0 Or String.Compare(strPreviousCmdLine, "/FL") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_w") = 0 Or String.Compare(strPreviousCmdLine, "/zoom_W") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_W") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_w") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_W") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_width") = 0 Or String.Compare(strPreviousCmdLine, "/zoom_Width") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_width") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_Width") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_WIDTH") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_horizontal") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_horizontal") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_Horizontal") = 0 Or String.Compare(strPreviousCmdLine, "/zoom_Horizontal") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_HORIZONTAL") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/zoom_horiz") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_horiz") = 0 Or String.Compare(strPreviousCmdLine, "/Zoom_Horiz") = 0 Or String.Compare(strPreviousCmdLine, "/zoom_Horiz") = 0 Or String.Compare(strPreviousCmdLine, "/ZOOM_HORIZ") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/disable") = 0 Or String.Compare(strPreviousCmdLine, "/Disable") = 0 Or String.Compare(strPreviousCmdLine, "/DISABLE") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/disables") = 0 Or String.Compare(strPreviousCmdLine, "/Disables") = 0 Or String.Compare(strPreviousCmdLine, "/DISABLES") = 0 Or _
+                 String.Compare(strPreviousCmdLine, "/D") = 0 Or String.Compare(strPreviousCmdLine, "/d") = 0)) Then
                 strParams = strParams & strCmdLine & " "
             End If
             If String.Compare(strCmdLine, "/access") = 0 Or String.Compare(strCmdLine, "/Access") = 0 Or String.Compare(strCmdLine, "/ACCESS") = 0 Or String.Compare(strCmdLine, "/acc") = 0 Or String.Compare(strCmdLine, "/Acc") = 0 Or String.Compare(strCmdLine, "/ACC") = 0 Or _
@@ -75,17 +75,17 @@ Partial Public Class Form1
 
         strParams = strParams.Trim()
         If bNewWindow = True Then
-            strReturn = Form.WebBrowser1.StatusText
+            strAddress = Form.WebBrowser1.StatusText
         Else
-            strReturn = Form.strURL.Trim()
+            strAddress = Form.strURL.Trim()
         End If
 
         ' A quote in the address is written as %22, so it cannot end the quoted argument.
-        strParams = strParams & " """ & Replace(strReturn, """", "%22") & """"
+        strParams = strParams & " """ & Replace(strAddress, """", "%22") & """"
 
         strParams = strParams.Trim()
 
-        If strReturn.Trim() = "" Or strReturn.Trim() = "about:blank" Or strReturn.Trim() = "http://about:blank" Or strReturn.Trim() = "http://" Then
+        If strAddress.Trim() = "" Or strAddress.Trim() = "about:blank" Or strAddress.Trim() = "http://about:blank" Or strAddress.Trim() = "http://" Then
         Else
             strProgram = strApplicationFolder & "\neuviewer.exe"
             Call StartProcess(Form, strProgram, strParams, nBrowser)

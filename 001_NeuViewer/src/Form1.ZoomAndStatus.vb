@@ -319,9 +319,9 @@ L0:
     ''' </summary>
     Public Sub Zoom_Display_Proc(ByVal Form As Form1, ByVal nZoomDisplayWidth As Integer, ByVal nZoomDisplayHeight As Integer, ByVal nZoomDisplayWidthMultiplier As Double, ByVal nZoomDisplayHeightMultiplier As Double, ByVal bCoarse As Boolean, ByVal bWindowAdjust As Boolean)
 
-        Dim MemSize_New As Size = New Size
-        MemSize_New.Width = nZoomDisplayWidth
-        MemSize_New.Height = nZoomDisplayHeight
+        Dim sizeWindowNew As Size = New Size
+        sizeWindowNew.Width = nZoomDisplayWidth
+        sizeWindowNew.Height = nZoomDisplayHeight
 
         Form.WebBrowser1.Size = Me.Size
         Form.Size = Me.Size
@@ -394,7 +394,7 @@ L0:
             Form.nZoomHorizontalHold = 100
             Form.nZoomVerticalHold = 100
             ' bWindowAdjust resizes the form to the new width and height.
-            If bWindowAdjust Then Form.Size = MemSize_New
+            If bWindowAdjust Then Form.Size = sizeWindowNew
 
             Exit Sub
 L0:
@@ -421,7 +421,7 @@ L0:
             ' lifted first, or the call would return at once.
             Form.bZoomChange = False
             Zoom_Proc(Form, True, False, Form.bZoomCoarse, Form.bZoomWindowAdjust, True)
-            If bWindowAdjust Then Form.Size = MemSize_New
+            If bWindowAdjust Then Form.Size = sizeWindowNew
 
             Exit Sub
         Else
@@ -453,13 +453,13 @@ L2:
             End If
             Form.bZoomChange = False
             Zoom_Proc(Form, False, False, Form.bZoomCoarse, Form.bZoomWindowAdjust, True)
-            If bWindowAdjust Then Form.Size = MemSize_New
+            If bWindowAdjust Then Form.Size = sizeWindowNew
             Exit Sub
 L3:
             If CheckBoxShowErrors.Checked Then MessageBox.Show("Zoom Error - General")
             Form.nZoomHorizontalHold = 100
             Form.nZoomVerticalHold = 100
-            If bWindowAdjust Then Form.Size = MemSize_New
+            If bWindowAdjust Then Form.Size = sizeWindowNew
 
         End If
         Exit Sub
