@@ -179,7 +179,7 @@ Module Module1
                 Console.WriteLine("USE /title INSTEAD OF /t")
                 Console.WriteLine("AND USE /tab INSTEAD OF \t")
                 NewTitle = "This Is My Title"
-                NewMessage = "This is my message." & Chr(13) & Chr(10) & "This is another line."
+                NewMessage = "This is my message." & Chr(CarriageReturn) & Chr(LineFeed) & "This is another line."
 				CvtStr2Byte(NewTitle, NewTitleBytes, TITLE_MAX_LEN)
 				CvtStr2Byte(NewMessage, NewMessageBytes, TITLE_MAX_LEN)
             End If
