@@ -51,7 +51,8 @@ Module Browser
     ''' Answers windows one after another: a title, then the xdotool words that answer it, where
     ''' "type" takes the rest of the words as text and a "\n" ending them presses Return, and
     ''' "click NAME" clicks its button of that name (the last window so named: a dialog may bear its
-    ''' button's name).
+    ''' button's name, and before its button is shown the last may be the dialog itself) again
+    ''' until no window so named is seen twice in a row, 2 seconds apart.
     ''' </summary>
     Public Function Answers(ByVal titlesAndWords As String()) As Process
         Dim script As String = Path.Combine(TestFolder, "answers.sh")
@@ -62,8 +63,9 @@ Module Browser
             Dim words As String = titlesAndWords(i + 1)
             Dim keys As String = words
             If words.StartsWith("click ") Then
-                lines.Add("timeout 30 xdotool search --sync --onlyvisible --name '^" & words.Substring(6) & "$' sleep 1")
-                lines.Add("xdotool mousemove --window $(xdotool search --onlyvisible --name '^" & words.Substring(6) & "$' | tail -1) 5 5 click 1")
+                Dim button As String = "xdotool search --onlyvisible --name '^" & words.Substring(6) & "$'"
+                lines.Add("timeout 30 " & button.Replace("search ", "search --sync ") & " sleep 1")
+                lines.Add("while " & button & " > /dev/null || { sleep 2; " & button & " > /dev/null; }; do xdotool mousemove --window $(" & button & " | tail -1) 5 5 click 1; sleep 2; done")
                 Continue For
             End If
             If words.StartsWith("type ") Then

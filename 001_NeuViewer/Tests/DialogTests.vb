@@ -14,7 +14,9 @@ Public Class DialogTests
         Dim shownAddress = form.ComboBoxAddress.Text
         answer = Browser.Answers({"Open", "click Cancel"})
         form.ButtonBrowse.PerformClick()
-        answer.WaitForExit()
+        ' Pumped: the closed dialog leaves the screen, and the answer ends, only once the form's
+        ' thread talks to the display again.
+        Assert.True(Browser.Pump(Function() answer.HasExited))
         Browser.Pump(Function() False, 1)
         Assert.Equal(shownAddress, form.ComboBoxAddress.Text)
         Assert.Contains("Browse Page", form.Text)
